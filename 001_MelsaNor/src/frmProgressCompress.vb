@@ -1,0 +1,34 @@
+Public Class frmProgressCompress
+    Dim ProgressVal As Integer = 1
+
+    Private Sub frmProgressCompress_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' If the job already finished, close before showing.
+        If boolCompressProgress = True Then
+            Me.Close()
+            Exit Sub
+        End If
+        Application.DoEvents()
+        Me.PanelProgressBar.Visible = True
+        Me.Timer1.Enabled = True
+        Application.DoEvents()
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        ' Disabled so DoEvents cannot re-enter this tick.
+        Me.Timer1.Enabled = False
+        If boolCompressProgress = True Then
+            Me.Close()
+            Exit Sub
+        End If
+        Application.DoEvents()
+        ProgressVal = ProgressVal + 2
+        ' Width 336: steps 1, 3 … 335, then wraps to 1.
+        If ProgressVal > PanelProgressBar.Width Then
+            ProgressVal = 1
+        End If
+        Me.LabelProgressBar.Left = ProgressVal
+        ProgressCompressLoading = True
+        Me.Timer1.Enabled = True
+    End Sub
+
+End Class

@@ -1,0 +1,33 @@
+Public Class frmProgressExtract
+    Dim ProgressVal As Integer = 1
+
+    Private Sub frmProgressExtract_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' If extraction already finished, close before showing.
+        If boolExtractProgress = True Then
+            Me.Close()
+            Exit Sub
+        End If
+        Application.DoEvents()
+        Me.PanelProgressBar.Visible = True
+        Me.Timer1.Enabled = True
+        Application.DoEvents()
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        ' Disabled so DoEvents cannot re-enter this tick.
+        Me.Timer1.Enabled = False
+        If boolExtractProgress = True Then
+            Me.Close()
+            Exit Sub
+        End If
+        Application.DoEvents()
+        ProgressVal = ProgressVal + 2
+        ' Width 336: steps 1, 3 … 335, then wraps to 1.
+        If ProgressVal > PanelProgressBar.Width Then
+            ProgressVal = 1
+        End If
+        Me.LabelProgressBar.Left = ProgressVal
+        ' Re-enabled only while boolExtractProgress is false.
+        Me.Timer1.Enabled = True
+    End Sub
+End Class

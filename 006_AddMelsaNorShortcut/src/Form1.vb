@@ -1,0 +1,23 @@
+#Region " Directives "
+
+Imports IWshRuntimeLibrary
+
+#End Region
+
+''' <summary>
+''' Has no controls of its own; the shortcut work runs from main.
+''' </summary>
+Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+
+    End Sub
+
+End Class

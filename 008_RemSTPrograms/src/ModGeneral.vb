@@ -1,0 +1,61 @@
+Imports Microsoft.Win32
+
+Module ModGeneral
+    Public Sub main()
+        Dim sw As IO.StreamReader
+        Dim objReg As RegistryKey
+        Dim keyname As String
+        Dim s As String
+        Dim sww As IO.StreamWriter
+        Try
+            ' Without the path file nothing is removed, and the startup entry below also stays.
+            If FileExists(Application.StartupPath & "\stfileloc.stp") = False Then Exit Sub
+
+            sw = New IO.StreamReader(Application.StartupPath & "\stfileloc.stp")
+            s = sw.ReadLine
+            ' The reader is closed before the delete below, so its open handle cannot block it.
+            sw.Close()
+            sw = Nothing
+
+            IO.File.Delete(Application.StartupPath & "\stfileloc.stp")
+            ' If the delete did not take, "done" overwrites the stored folder path.
+            If FileExists(Application.StartupPath & "\stfileloc.stp") Then
+                sww = New IO.StreamWriter(Application.StartupPath & "\stfileloc.stp", False)
+                sww.WriteLine("done")
+                sww.Close()
+                sww = Nothing
+            End If
+
+            If Trim(s) <> "" Then
+                If FolderExists(s) Then
+                    ' Only a folder whose path contains "MelsaNor Programs" is deleted, along
+                    ' with all its contents.
+                    If InStr(s, "MelsaNor Programs") > 0 Then
+                        Dim di As New IO.DirectoryInfo(s)
+                        di.Delete(True)
+                    End If
+                End If
+            End If
+
+            ' Deleting this Run value stops the helper from starting again at the next sign-in.
+            objReg = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+            For Each keyname In objReg.GetValueNames
+                If Trim(keyname) = "RemSTPrograms" Then
+                    objReg.DeleteValue("RemSTPrograms")
+                    Exit For
+                End If
+            Next
+
+        Catch ex As Exception
+        End Try
+    End Sub
+    Public Function FileExists(ByVal FileFullPath As String) As Boolean
+        Dim fi As New IO.FileInfo(FileFullPath)
+        FileExists = fi.Exists
+    End Function
+
+    Public Function FolderExists(ByVal FolderPath As String) As Boolean
+        Dim di As New IO.DirectoryInfo(FolderPath)
+        FolderExists = di.Exists
+    End Function
+End Module
