@@ -13,7 +13,9 @@ Public Class Form1
         ' it even when an error was shown.
         Timer1.Enabled = False
         Try
-
+            CloseMelsanor()
+            WaitMelsanorSetting()
+            ModGeneral.main()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Uninstall")
         End Try

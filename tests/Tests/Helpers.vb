@@ -1,0 +1,125 @@
+Imports System.IO
+Imports System.Threading
+Imports Microsoft.Win32
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the built programs under Mono as their users do, and answers their dialogs with xdotool.
+''' </summary>
+Public Module Helpers
+
+    Public ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", ".."))
+
+    Public Function Built(ByVal part As String, ByVal file As String) As String
+        Return Path.Combine(Root, "out", part, file)
+    End Function
+
+    Public Function NewFolder() As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "melsanor-test-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>
+    ''' Copies the built files of a part (its .exe and .dll files) into a folder.
+    ''' </summary>
+    Public Sub Install(ByVal part As String, ByVal folder As String)
+        Directory.CreateDirectory(folder)
+        For Each f As String In Directory.GetFiles(Path.Combine(Root, "out", part))
+            If f.EndsWith(".exe") Or f.EndsWith(".dll") Then File.Copy(f, Path.Combine(folder, Path.GetFileName(f)), True)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Starts the program as the README does (MONO_IOMAP=all, MONO_PATH its folder) and waits
+    ''' for it; dialogs holds pairs of a window title and the keys that answer it, in order.
+    ''' </summary>
+    Public Function Run(ByVal exe As String, ByVal args As String, Optional ByVal dialogs As String() = Nothing, Optional ByVal home As String = Nothing) As Integer
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args)
+        psi.UseShellExecute = False
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        psi.EnvironmentVariables("MONO_PATH") = Path.GetDirectoryName(exe)
+        If home IsNot Nothing Then psi.EnvironmentVariables("HOME") = home
+        Dim p As Process = Process.Start(psi)
+        Try
+            If dialogs IsNot Nothing Then
+                For i As Integer = 0 To dialogs.Length - 1 Step 2
+                    Answer(dialogs(i), dialogs(i + 1))
+                Next
+            End If
+            Assert.True(p.WaitForExit(60000), exe & " did not end")
+            Return p.ExitCode
+        Finally
+            If Not p.HasExited Then p.Kill()
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Waits for a window with this exact title and types the keys into it.
+    ''' </summary>
+    Public Sub Answer(ByVal title As String, ByVal keys As String)
+        Dim id As String = WaitWindow(title)
+        Xdotool("windowfocus --sync " & id & " key --delay 100 " & keys)
+    End Sub
+
+    Public Function WaitWindow(ByVal title As String) As String
+        For i As Integer = 1 To 300
+            Dim ids As String = Xdotool("search --onlyvisible --name ""^" & title & "$""").Trim()
+            If ids <> "" Then Thread.Sleep(300) : Return ids.Split(ControlChars.Lf)(0)
+            Thread.Sleep(100)
+        Next
+        Throw New Exception("no window " & title)
+    End Function
+
+    Public Function Xdotool(ByVal args As String) As String
+        Dim psi As New ProcessStartInfo("xdotool", args)
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        Dim p As Process = Process.Start(psi)
+        Dim text As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return text
+    End Function
+
+    ''' <summary>
+    ''' Waits until the condition holds, for programs that start others without waiting for them.
+    ''' </summary>
+    Public Function Eventually(ByVal condition As Func(Of Boolean)) As Boolean
+        For i As Integer = 1 To 150
+            If condition() Then Return True
+            Thread.Sleep(100)
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Reads a registry value afresh (Mono keeps the registry in files that other processes
+    ''' change); Nothing when the key or value is missing.
+    ''' </summary>
+    Public Function RegValue(ByVal hive As RegistryKey, ByVal key As String, ByVal name As String) As Object
+        Using k As RegistryKey = hive.OpenSubKey(key)
+            If k Is Nothing Then Return Nothing
+            Return k.GetValue(name)
+        End Using
+    End Function
+
+    Public Sub SetRegValue(ByVal hive As RegistryKey, ByVal key As String, ByVal name As String, ByVal value As String)
+        Using k As RegistryKey = hive.CreateSubKey(key)
+            k.SetValue(name, value)
+        End Using
+    End Sub
+
+    Public Const RunKey As String = "Software\Microsoft\Windows\CurrentVersion\Run"
+    Public Const FileHandler As String = "*\shellex\ContextMenuHandlers\MelsaNorRC"
+    Public Const FolderHandler As String = "Directory\shellex\ContextMenuHandlers\MelsaNorRC"
+    Public Const HandlerId As String = "{CC37296A-C80E-4743-8565-2610FD77A045}"
+
+    Public Sub RemoveHandlerKeys()
+        Registry.ClassesRoot.DeleteSubKeyTree(FileHandler, False)
+        Registry.ClassesRoot.DeleteSubKeyTree(FolderHandler, False)
+        Registry.LocalMachine.DeleteSubKeyTree("Software\MelsaNorRC", False)
+    End Sub
+
+End Module
