@@ -53,6 +53,8 @@ Module ModGeneral
     Public frm_report As New frmReport
     Public strPassword As String
     Public szZipPass As String
+    Public Const maxTrialDay As Integer = 30
+    Public NumDayTrial As Integer
     Private m_Mutex As Mutex
     Private m_UniqueIdentifier As String
     Private Declare Function GetDiskFreeSpaceEx Lib "kernel32" Alias "GetDiskFreeSpaceExA" (ByVal lpDirectoryName As String, ByRef lpFreeBytesAvailableToCaller As Long, ByRef lpTotalNumberOfBytes As Long, ByRef lpTotalNumberOfFreeBytes As Long) As Long
@@ -615,7 +617,7 @@ Module ModGeneral
     Public Function IsWindowFolder(ByVal FileName As String) As Boolean
         Dim Y As Integer
         Y = Len(UCase(System.Environment.GetEnvironmentVariable("WINDIR")))
-        If UCase(System.Environment.GetEnvironmentVariable("WINDIR")) = Left(UCase(FileName), Y) Then
+        If Y > 0 And UCase(System.Environment.GetEnvironmentVariable("WINDIR")) = Left(UCase(FileName), Y) Then
             Return True
         Else
             Return False
@@ -626,7 +628,7 @@ Module ModGeneral
     Public Function IsProgramFolder(ByVal FileName As String) As Boolean
         Dim Y As Integer
         Y = Len(UCase(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)))
-        If UCase(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)) = Left(UCase(FileName), Y) Then
+        If Y > 0 And UCase(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)) = Left(UCase(FileName), Y) Then
             Return True
         Else
             Return False
@@ -689,4 +691,44 @@ Module ModGeneral
         End If
 
     End Function
+
+    ''' <summary>
+    ''' Whole days since the first use, which the first call records in the registry for
+    ''' MelsaNor.exe and myzip.exe alike; a clock set before that day gives a negative count.
+    ''' </summary>
+    Public Function trialCheckTrialPeriod() As Integer
+        Dim trialKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\MelsaNor")
+        Dim szFirstUse As String = trialKey.GetValue(APPID & "FirstUse", "")
+        If szFirstUse = "" Then
+            szFirstUse = Today.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
+            trialKey.SetValue(APPID & "FirstUse", szFirstUse)
+        End If
+        trialKey.Close()
+        Return DateDiff(DateInterval.Day, Date.ParseExact(szFirstUse, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), Today)
+    End Function
+
+    ''' <summary>
+    ''' Overwrites the file's bytes with zeros, then deletes it.
+    ''' </summary>
+    Public Sub STWipe(ByVal szFile As String)
+        Dim zeros(65535) As Byte
+        Dim remaining As Long = FileLen(szFile)
+        Using fs As New FileStream(szFile, FileMode.Open, FileAccess.Write)
+            While remaining > 0
+                fs.Write(zeros, 0, CInt(Math.Min(zeros.Length, remaining)))
+                remaining -= zeros.Length
+            End While
+        End Using
+        File.Delete(szFile)
+    End Sub
+
+    ''' <summary>
+    ''' Wipes every file under the folder, then deletes the folder and its subfolders.
+    ''' </summary>
+    Public Sub RecurseDir(ByVal szFolder As String)
+        For Each szFile As String In Directory.GetFiles(szFolder, "*", SearchOption.AllDirectories)
+            STWipe(szFile)
+        Next
+        Directory.Delete(szFolder, True)
+    End Sub
 End Module
