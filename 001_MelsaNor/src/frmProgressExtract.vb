@@ -17,6 +17,9 @@ Public Class frmProgressExtract
         ' Disabled so DoEvents cannot re-enter this tick.
         Me.Timer1.Enabled = False
         If boolExtractProgress = True Then
+            ' Ticks on until the close takes: under Mono, a dialog shown modally on another
+            ' thread keeps this form disabled, and Close does nothing meanwhile.
+            Me.Timer1.Enabled = True
             Me.Close()
             Exit Sub
         End If

@@ -92,7 +92,7 @@ Partial Class frmReport
         Me.ListView1.Name = "ListView1"
         Me.ListView1.Size = New System.Drawing.Size(504, 184)
         Me.ListView1.TabIndex = 7
-        Me.ListView1.View = System.Windows.Forms.View.Details
+        Me.ListView1.View = System.Windows.Forms.View.List
         '
         'Label6
         '

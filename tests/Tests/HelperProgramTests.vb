@@ -22,7 +22,7 @@ Public Class HelperProgramTests
 
     <Fact>
     Public Sub CreateRegRoot_AddsTheFileAndFolderHandlerKeys()
-        Assert.Equal(0, Run(Built("004_createRegRoot", "createRegRoot.exe"), ""))
+        Assert.Equal(0, Run(Built("004_createRegRoot", "createRegRoot.exe"), "", Nothing))
         Assert.Equal(HandlerId, RegValue(Registry.ClassesRoot, FileHandler, ""))
         Assert.Equal(HandlerId, RegValue(Registry.ClassesRoot, FolderHandler, ""))
     End Sub
@@ -33,7 +33,7 @@ Public Class HelperProgramTests
         Install("002_myCtMenu", setup)
         Install("004_createRegRoot", Path.Combine(work, "Bin"))
         File.WriteAllText(Path.Combine(work, "Bin", "MelsaNorRC.dll"), "")
-        Run(Path.Combine(setup, "myCtMenu.exe"), "")
+        Run(Path.Combine(setup, "myCtMenu.exe"), "", Nothing)
         Assert.Equal("regsvr32 /s """ & work & "\Bin\MelsaNorRC.dll""", File.ReadAllText(Path.Combine(setup, "regsvrBat.bat")).Trim())
         Assert.True(Eventually(Function() HandlerId.Equals(RegValue(Registry.ClassesRoot, FolderHandler, ""))))
     End Sub
@@ -49,7 +49,7 @@ Public Class HelperProgramTests
         Install("009_stdreg", bin)
         Install("005_RemMelsaNorShortcut", bin)
         File.WriteAllText(Path.Combine(bin, "MelsaNorRC.dll"), "")
-        Run(Path.Combine(bin, "myCtMenu.exe"), """" & work & """", home:=home)
+        Run(Path.Combine(bin, "myCtMenu.exe"), """" & work & """", home)
         Assert.Equal("regsvr32 /s /u """ & bin & "\MelsaNorRC.dll""", File.ReadAllText(Path.Combine(bin, "regsvrUBat.bat")).Trim())
         Assert.Equal(work, File.ReadAllText(Path.Combine(bin, "stfileloc.stp")).Trim())
         Assert.True(Eventually(Function() Not File.Exists(shortcut)))
@@ -59,8 +59,8 @@ Public Class HelperProgramTests
     Public Sub Uninstall_WithNoArgumentOrAMissingFolder_WritesAndStartsNothing()
         Install("003_myCtMenu", work)
         File.WriteAllText(Path.Combine(work, "MelsaNorRC.dll"), "")
-        Run(Path.Combine(work, "myCtMenu.exe"), "")
-        Run(Path.Combine(work, "myCtMenu.exe"), """" & Path.Combine(work, "gone") & """")
+        Run(Path.Combine(work, "myCtMenu.exe"), "", Nothing)
+        Run(Path.Combine(work, "myCtMenu.exe"), """" & Path.Combine(work, "gone") & """", Nothing)
         Assert.False(File.Exists(Path.Combine(work, "stfileloc.stp")))
         Assert.False(File.Exists(Path.Combine(work, "regsvrUBat.bat")))
     End Sub
@@ -76,12 +76,12 @@ Public Class HelperProgramTests
         Dim programFolder As String = Path.Combine(drive, "MelsaNor Programs")
         Assert.False(Directory.Exists(drive))
         Try
-            Run(exe, "", home:=home)
+            Run(exe, "", home)
             Assert.False(File.Exists(desktop))
             Directory.CreateDirectory(Path.Combine(programFolder, "MelsaNorProgram"))
             File.WriteAllText(Path.Combine(programFolder, "MelsaNor Launchpad.exe"), "")
             File.WriteAllText(Path.Combine(programFolder, "MelsaNorProgram", "LaunchpadNet.exe"), "")
-            Run(exe, "", home:=home)
+            Run(exe, "", home)
         Finally
             Directory.Delete(drive, True)
         End Try
@@ -100,10 +100,10 @@ Public Class HelperProgramTests
             File.WriteAllText(shortcut, "")
         Next
         Dim exe As String = Built("005_RemMelsaNorShortcut", "RemMelsaNorShortcut.exe")
-        Assert.Equal(0, Run(exe, "", home:=home))
+        Assert.Equal(0, Run(exe, "", home))
         Assert.False(File.Exists(desktop))
         Assert.False(File.Exists(programs))
-        Assert.Equal(0, Run(exe, "", home:=home))
+        Assert.Equal(0, Run(exe, "", home))
     End Sub
 
     Private Function StdregFolder(ByVal withRemover As Boolean) As String
@@ -124,7 +124,7 @@ Public Class HelperProgramTests
     <Fact>
     Public Sub Stdreg_RemovesTheHandlerKeysAndLicenceCheckersAndSchedulesTheRemover()
         Dim bin As String = StdregFolder(True)
-        Run(Path.Combine(bin, "stdreg.exe"), "", {"Uninstallation MelsaNor", "Return"})
+        Run(Path.Combine(bin, "stdreg.exe"), "", Nothing, Sub() Answer("Uninstallation MelsaNor", "Return"))
         Assert.Null(RegValue(Registry.ClassesRoot, FileHandler, ""))
         Assert.Null(RegValue(Registry.ClassesRoot, FolderHandler, ""))
         Assert.Null(RegValue(Registry.LocalMachine, "Software\MelsaNorRC", ""))
@@ -136,7 +136,7 @@ Public Class HelperProgramTests
     <Fact>
     Public Sub Stdreg_WithoutTheRemover_SaysItIsMissingAndChangesNothing()
         Dim bin As String = StdregFolder(False)
-        Run(Path.Combine(bin, "stdreg.exe"), "", {"stdreg", "Return"})
+        Run(Path.Combine(bin, "stdreg.exe"), "", Nothing, Sub() Answer("stdreg", "Return"))
         Assert.Equal(HandlerId, RegValue(Registry.ClassesRoot, FileHandler, ""))
         Assert.Equal("x", RegValue(Registry.CurrentUser, RunKey, "STChkmyzipLic"))
         Assert.Null(RegValue(Registry.CurrentUser, RunKey, "RemSTPrograms"))
@@ -147,7 +147,7 @@ Public Class HelperProgramTests
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(work, "bin", "stfileloc.stp"), folder)
         SetRegValue(Registry.CurrentUser, RunKey, "RemSTPrograms", "x")
-        Run(Path.Combine(work, "bin", "RemSTPrograms.exe"), "")
+        Run(Path.Combine(work, "bin", "RemSTPrograms.exe"), "", Nothing)
         Assert.False(File.Exists(Path.Combine(work, "bin", "stfileloc.stp")))
         Assert.Null(RegValue(Registry.CurrentUser, RunKey, "RemSTPrograms"))
         Return folder

@@ -6,7 +6,7 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs the built programs under Mono as their users do, and answers their dialogs with xdotool.
+''' Runs the built programs under Mono as their users do, and answers their windows with xdotool.
 ''' </summary>
 Public Module Helpers
 
@@ -23,20 +23,21 @@ Public Module Helpers
     End Function
 
     ''' <summary>
-    ''' Copies the built files of a part (its .exe and .dll files) into a folder.
+    ''' Copies the built files of a part into a folder.
     ''' </summary>
     Public Sub Install(ByVal part As String, ByVal folder As String)
         Directory.CreateDirectory(folder)
         For Each f As String In Directory.GetFiles(Path.Combine(Root, "out", part))
-            If f.EndsWith(".exe") Or f.EndsWith(".dll") Then File.Copy(f, Path.Combine(folder, Path.GetFileName(f)), True)
+            File.Copy(f, Path.Combine(folder, Path.GetFileName(f)), True)
         Next
     End Sub
 
     ''' <summary>
-    ''' Starts the program as the README does (MONO_IOMAP=all, MONO_PATH its folder) and waits
-    ''' for it; dialogs holds pairs of a window title and the keys that answer it, in order.
+    ''' Starts the program as the README does (MONO_IOMAP=all, MONO_PATH its folder), takes the
+    ''' steps that answer its windows in turn, and waits for it to end. home, when given, stands
+    ''' for the user's home folder.
     ''' </summary>
-    Public Function Run(ByVal exe As String, ByVal args As String, Optional ByVal dialogs As String() = Nothing, Optional ByVal home As String = Nothing) As Integer
+    Public Function Run(ByVal exe As String, ByVal args As String, ByVal home As String, ByVal ParamArray steps As Action()) As Integer
         Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args)
         psi.UseShellExecute = False
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
@@ -44,11 +45,9 @@ Public Module Helpers
         If home IsNot Nothing Then psi.EnvironmentVariables("HOME") = home
         Dim p As Process = Process.Start(psi)
         Try
-            If dialogs IsNot Nothing Then
-                For i As Integer = 0 To dialogs.Length - 1 Step 2
-                    Answer(dialogs(i), dialogs(i + 1))
-                Next
-            End If
+            For Each [step] As Action In steps
+                [step]()
+            Next
             Assert.True(p.WaitForExit(60000), exe & " did not end")
             Return p.ExitCode
         Finally
@@ -57,24 +56,43 @@ Public Module Helpers
     End Function
 
     ''' <summary>
-    ''' Waits for a window with this exact title and types the keys into it.
+    ''' Waits for a shown window with exactly this name: a form's title, or a control's text (Mono
+    ''' gives each control a window of its own); only forms when topLevel is set.
     ''' </summary>
-    Public Sub Answer(ByVal title As String, ByVal keys As String)
-        Dim id As String = WaitWindow(title)
-        Xdotool("windowfocus --sync " & id & " key --delay 100 " & keys)
-    End Sub
-
-    Public Function WaitWindow(ByVal title As String) As String
+    Public Function WaitWindow(ByVal name As String, Optional ByVal topLevel As Boolean = False) As String
+        Dim pattern As String = "^" & Text.RegularExpressions.Regex.Escape(name) & "$"
         For i As Integer = 1 To 300
-            Dim ids As String = Xdotool("search --onlyvisible --name ""^" & title & "$""").Trim()
+            Dim ids As String = Xdotool("search", "--maxdepth", If(topLevel, "1", "99"), "--onlyvisible", "--name", pattern).Trim()
             If ids <> "" Then Thread.Sleep(300) : Return ids.Split(ControlChars.Lf)(0)
             Thread.Sleep(100)
         Next
-        Throw New Exception("no window " & title)
+        Throw New Exception("no window " & name)
     End Function
 
-    Public Function Xdotool(ByVal args As String) As String
-        Dim psi As New ProcessStartInfo("xdotool", args)
+    ''' <summary>
+    ''' Types keys (xdotool key names) into the form with this title.
+    ''' </summary>
+    Public Sub Answer(ByVal title As String, ByVal keys As String)
+        Xdotool({"windowfocus", "--sync", WaitWindow(title, True), "key", "--delay", "100"}.Concat(keys.Split(" "c)).ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the shown control with this text.
+    ''' </summary>
+    Public Sub Click(ByVal text As String)
+        Xdotool("mousemove", "--window", WaitWindow(text), "5", "5", "click", "1")
+        Thread.Sleep(300)
+    End Sub
+
+    Public Sub TypeText(ByVal text As String)
+        Xdotool("type", "--delay", "50", text)
+    End Sub
+
+    ''' <summary>
+    ''' Runs xdotool; an argument with spaces is quoted.
+    ''' </summary>
+    Public Function Xdotool(ByVal ParamArray args As String()) As String
+        Dim psi As New ProcessStartInfo("xdotool", String.Join(" ", args.Select(Function(a) If(a.Contains(" "), """" & a & """", a))))
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         Dim p As Process = Process.Start(psi)
@@ -107,7 +125,7 @@ Public Module Helpers
 
     Public Sub SetRegValue(ByVal hive As RegistryKey, ByVal key As String, ByVal name As String, ByVal value As String)
         Using k As RegistryKey = hive.CreateSubKey(key)
-            k.SetValue(name, value)
+            If value Is Nothing Then k.DeleteValue(name, False) Else k.SetValue(name, value)
         End Using
     End Sub
 
