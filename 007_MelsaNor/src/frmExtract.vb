@@ -82,6 +82,13 @@ Public Class frmExtract
         getDetail = k_Info.s_File
     End Function
 
+    ''' <summary>
+    ''' Lists each file of the cabinet during the listing pass in Load.
+    ''' </summary>
+    Private Sub evBeforeCopyFile(ByVal k_Info As Extract.kCabinetFileInfo)
+        If showExtract Then lv.Items.Add(getDetail(k_Info))
+    End Sub
+
     Private Sub cmdExtractSame_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExtractSame.Click
         Dim szCurrentIteminList As String
         Dim tmpExtract As Extract
@@ -117,7 +124,7 @@ Public Class frmExtract
                     ' gives "photos" and 0, so files go into a subfolder "photos\".
                     tmpPos = InStrRev(MyName, ".")
                     Dim progressThread As Threading.Thread
-                    progressThread = New Threading.Thread(AddressOf showExtractProgress)
+                    progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
                     If tmpPos > 1 Then
                         progressThread.Start()
                         ' DoEvents lets pending window messages run, including the start of the
@@ -169,7 +176,7 @@ Public Class frmExtract
 
                     tmpPos = InStrRev(MyName, ".")
                     Dim progressThread As Threading.Thread
-                    progressThread = New Threading.Thread(AddressOf showExtractProgress)
+                    progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
                     If tmpPos > 1 Then
                         progressThread.Start()
                         Application.DoEvents()
@@ -217,7 +224,7 @@ Public Class frmExtract
 
                 tmpPos = InStrRev(MyName, ".")
                 Dim progressThread As Threading.Thread
-                progressThread = New Threading.Thread(AddressOf showExtractProgress)
+                progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
                 If tmpPos > 1 Then
                     progressThread.Start()
                     Application.DoEvents()
@@ -258,7 +265,7 @@ Public Class frmExtract
 
                 tmpPos = InStrRev(MyName, ".")
                 Dim progressThread As Threading.Thread
-                progressThread = New Threading.Thread(AddressOf showExtractProgress)
+                progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
                 If tmpPos > 1 Then
                     progressThread.Start()
                     Application.DoEvents()
@@ -316,7 +323,7 @@ Public Class frmExtract
 
                     tmpPos = InStrRev(MyName, ".")
                     Dim progressThread As Threading.Thread
-                    progressThread = New Threading.Thread(AddressOf showExtractProgress)
+                    progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
                     Dim tmpMe As String
                     Dim tmpSavePath As String
                     If tmpPos > 1 Then
@@ -368,7 +375,7 @@ Public Class frmExtract
 
                     tmpPos = InStrRev(MyName, ".")
                     Dim progressThread As Threading.Thread
-                    progressThread = New Threading.Thread(AddressOf showExtractProgress)
+                    progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
                     Dim tmpMe As String
                     Dim tmpSavePath As String
                     If tmpPos > 1 Then
@@ -423,7 +430,7 @@ Public Class frmExtract
 
                 tmpPos = InStrRev(MyName, ".")
                 Dim progressThread As Threading.Thread
-                progressThread = New Threading.Thread(AddressOf showExtractProgress)
+                progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
                 Dim tmpMe As String
                 Dim tmpSavePath As String
                 If tmpPos > 1 Then
@@ -471,7 +478,7 @@ Public Class frmExtract
 
                 tmpPos = InStrRev(MyName, ".")
                 Dim progressThread As Threading.Thread
-                progressThread = New Threading.Thread(AddressOf showExtractProgress)
+                progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
                 Dim tmpMe As String
                 Dim tmpSavePath As String
                 If tmpPos > 1 Then

@@ -30,7 +30,7 @@ Partial Class frmRarExtract
         Try
 
             If chkAll.Checked Then
-                td = New Threading.Thread(AddressOf showExtractProgress)
+                td = New Threading.Thread(AddressOf ShowNoticeExtract)
                 td.Start()
                 ' The extraction below runs on the UI thread and blocks it until done, so
                 ' pending messages get one turn here first.
@@ -72,7 +72,7 @@ Partial Class frmRarExtract
                         sArray(L) = Me.lv.SelectedItems.Item(L).Text
                     Next
 
-                    td = New Threading.Thread(AddressOf showExtractProgress)
+                    td = New Threading.Thread(AddressOf ShowNoticeExtract)
                     td.Start()
                     Application.DoEvents()
                     d.UnPack(sArray, getSourcePath(strRarFile))
@@ -96,7 +96,7 @@ Partial Class frmRarExtract
             End Select
         Catch ex As Exception
             MsgBox(ex.Message)
-            frmMessageEctractNew.Close()
+            frmProgressExtract1.Close()
         End Try
     End Sub
 
@@ -111,7 +111,7 @@ Partial Class frmRarExtract
                 ' before any thread is started or anything is unpacked.
                 If szPath = "" Then Exit Sub
 
-                td = New Threading.Thread(AddressOf showExtractProgress)
+                td = New Threading.Thread(AddressOf ShowNoticeExtract)
                 td.Start()
                 Application.DoEvents()
 
@@ -148,7 +148,7 @@ Partial Class frmRarExtract
                     ' leaves before any thread is started or anything is unpacked.
                     If szPath = "" Then Exit Sub
 
-                    td = New Threading.Thread(AddressOf showExtractProgress)
+                    td = New Threading.Thread(AddressOf ShowNoticeExtract)
                     td.Start()
                     Application.DoEvents()
 
@@ -194,6 +194,29 @@ Partial Class frmRarExtract
     End Function
 
     Private boolExtractRar As Boolean
+
+    ''' <summary>
+    ''' On the first activation only, opens the archive and lists its entries; a file that is not a
+    ''' RAR archive is refused and the form closes.
+    ''' </summary>
+    Private Sub frmRarExtract_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+        If boolExtractRar Then Exit Sub
+        boolExtractRar = True
+        If DecompressSuccess() = False Then
+            MsgBox("Sorry! Fail to open " & strRarFile, MsgBoxStyle.Critical, "Error")
+            Me.Close()
+            Exit Sub
+        End If
+        For Each r As Decompressor.RAREntry In d.RARFiles
+            Dim lvi As New ListViewItem(r.FileName)
+            lvi.SubItems.Add(CStr(r.Attributes))
+            lvi.SubItems.Add(CStr(r.PackSize))
+            lvi.SubItems.Add(CStr(r.UnPackSize))
+            lvi.SubItems.Add(Hex(r.CRC))
+            lv.Items.Add(lvi)
+        Next
+        AddHandler d.OnUnpacked, AddressOf Unpacked
+    End Sub
 
     Private Sub frmRarExtract_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadCaption()

@@ -228,7 +228,7 @@ Public Class frmWinExtract
 
             If zf.Encrypted Then
 
-                password = InputBoxPassword()
+                password = InputBoxPassword(strWinFile)
                 ' An empty answer from the password box counts as cancel.
                 If password <> "" Then
                 Else
@@ -237,7 +237,7 @@ Public Class frmWinExtract
             End If
             ' Progress runs on its own thread. boolExtractProgress is set to True once extraction
             ' ends or fails.
-            Dim thr As New Thread(AddressOf showExtractProgress)
+            Dim thr As New Thread(AddressOf ShowNoticeExtract)
             thr.Start()
             System.Windows.Forms.Application.DoEvents()
             Try
@@ -278,7 +278,7 @@ Public Class frmWinExtract
             ' Directories never prompt. Each encrypted file asks for its own password, and an
             ' empty answer stops the loop.
             If Not zf.IsDirectory And zf.Encrypted Then
-                password = InputBoxPassword()
+                password = InputBoxPassword(strWinFile)
                 If password <> "" Then
                 Else
                     Exit For
@@ -286,7 +286,7 @@ Public Class frmWinExtract
             End If
             Try
 
-                Dim thr As New Thread(AddressOf showExtractProgress)
+                Dim thr As New Thread(AddressOf ShowNoticeExtract)
                 thr.Start()
                 System.Windows.Forms.Application.DoEvents()
 
@@ -337,7 +337,7 @@ Public Class frmWinExtract
 
             If zf.Encrypted Then
 
-                password = InputBoxPassword()
+                password = InputBoxPassword(strWinFile)
                 If password <> "" Then
                 Else
                     Exit Sub
@@ -348,7 +348,7 @@ Public Class frmWinExtract
             Dim strTargetPath As String = GetPath()
             If strTargetPath = "" Then Exit Sub
 
-            Dim thr As New Thread(AddressOf showExtractProgress)
+            Dim thr As New Thread(AddressOf ShowNoticeExtract)
             thr.Start()
             System.Windows.Forms.Application.DoEvents()
             Try
@@ -385,7 +385,7 @@ Public Class frmWinExtract
 
             ' Unlike the same-folder path, directories marked encrypted also prompt here.
             If zf.Encrypted Then
-                password = InputBoxPassword()
+                password = InputBoxPassword(strWinFile)
                 If password <> "" Then
                 Else
                     Exit For
@@ -398,7 +398,7 @@ Public Class frmWinExtract
                 Dim selectedpath As String = GetPath()
                 If selectedpath = "" Then Exit For
 
-                Dim thr As New Thread(AddressOf showExtractProgress)
+                Dim thr As New Thread(AddressOf ShowNoticeExtract)
                 thr.Start()
                 System.Windows.Forms.Application.DoEvents()
 
