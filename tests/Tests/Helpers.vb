@@ -23,12 +23,14 @@ Public Module Helpers
     End Function
 
     ''' <summary>
-    ''' Copies the built files of a part into a folder.
+    ''' Copies the built files of a part, with their subfolders, into a folder.
     ''' </summary>
     Public Sub Install(ByVal part As String, ByVal folder As String)
-        Directory.CreateDirectory(folder)
-        For Each f As String In Directory.GetFiles(Path.Combine(Root, "out", part))
-            File.Copy(f, Path.Combine(folder, Path.GetFileName(f)), True)
+        Dim built As String = Path.Combine(Root, "out", part)
+        For Each f As String In Directory.GetFiles(built, "*", SearchOption.AllDirectories)
+            Dim target As String = Path.Combine(folder, f.Substring(built.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            File.Copy(f, target, True)
         Next
     End Sub
 
@@ -38,12 +40,7 @@ Public Module Helpers
     ''' for the user's home folder.
     ''' </summary>
     Public Function Run(ByVal exe As String, ByVal args As String, ByVal home As String, ByVal ParamArray steps As Action()) As Integer
-        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args)
-        psi.UseShellExecute = False
-        psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        psi.EnvironmentVariables("MONO_PATH") = Path.GetDirectoryName(exe)
-        If home IsNot Nothing Then psi.EnvironmentVariables("HOME") = home
-        Dim p As Process = Process.Start(psi)
+        Dim p As Process = Start(exe, args, home)
         Try
             For Each [step] As Action In steps
                 [step]()
@@ -53,6 +50,19 @@ Public Module Helpers
         Finally
             If Not p.HasExited Then p.Kill()
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Starts the program as Run does, without waiting; proxy, when given, is its http_proxy.
+    ''' </summary>
+    Public Function Start(ByVal exe As String, ByVal args As String, ByVal home As String, Optional ByVal proxy As String = Nothing) As Process
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & args)
+        psi.UseShellExecute = False
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        psi.EnvironmentVariables("MONO_PATH") = Path.GetDirectoryName(exe)
+        If home IsNot Nothing Then psi.EnvironmentVariables("HOME") = home
+        If proxy IsNot Nothing Then psi.EnvironmentVariables("http_proxy") = proxy
+        Return Process.Start(psi)
     End Function
 
     ''' <summary>
