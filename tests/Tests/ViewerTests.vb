@@ -1,0 +1,210 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Threading
+Imports System.Windows.Forms
+Imports MelsaNor
+Imports Xunit
+
+''' <summary>
+''' The archive viewers, shown in this process as frmTarget shows them, and the rules myzip.exe's
+''' jobs rest on.
+''' </summary>
+Public Class ViewerTests
+    Implements IDisposable
+
+    Private ReadOnly work As String = NewFolder()
+
+    Public Sub New()
+        ModMyzip.mainFrmTarget = New frmTarget
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ' A progress window that a viewer started closes once the extraction is marked done.
+        Thread.Sleep(500)
+        ModGeneral.boolExtractProgress = True
+        Thread.Sleep(500)
+        ModMyzip.mainFrmTarget.Dispose()
+        Directory.Delete(work, True)
+    End Sub
+
+    Private Function MakeZip(ByVal password As String) As String
+        Dim zip As String = Path.Combine(work, "pack.zip")
+        Using z As New Ionic.Zip.ZipFile
+            z.Password = password
+            For Each name As String In {"one.txt", "two.txt", "sub/three.txt"}
+                z.AddEntry(name, System.Text.Encoding.ASCII.GetBytes("content of " & name)).LastModified = New DateTime(2021, 3, 9, 8, 0, 0)
+            Next
+            z.Save(zip)
+        End Using
+        Return zip
+    End Function
+
+    Private Function ShowViewer(ByVal zip As String) As frmWinExtract
+        Dim viewer As New frmWinExtract
+        viewer.strWinFile = zip
+        viewer.Show()
+        Application.DoEvents()
+        Return viewer
+    End Function
+
+    Private Function Column(ByVal lv As ListView, ByVal index As Integer) As String()
+        Return lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(index).Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ZipViewer_ListsEveryEntryWithItsSizesAndDate()
+        Dim viewer As frmWinExtract = ShowViewer(MakeZip(Nothing))
+        Assert.Equal({"one.txt", "two.txt", "three.txt"}, Column(viewer.lv, 0))
+        Assert.Equal({"18", "18", "24"}, Column(viewer.lv, 2))
+        Assert.Equal("2021-03-09 08:00:00", viewer.lv.Items(2).SubItems(3).Text)
+        Assert.Equal("sub/three.txt", viewer.lv.Items(2).SubItems(4).Text)
+        viewer.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ZipViewer_ExtractsTheChosenEntriesAndNoMore()
+        Dim zip As String = MakeZip(Nothing)
+        Dim viewer As frmWinExtract = ShowViewer(zip)
+        viewer.chkAll.Checked = False
+        viewer.chkDelete.Checked = False
+        viewer.lv.Items(0).Selected = True
+        viewer.lv.Items(2).Selected = True
+        viewer.cmdExtractSame.PerformClick()
+        Assert.True(File.Exists(Path.Combine(work, "one.txt")))
+        Assert.True(File.Exists(Path.Combine(work, "sub", "three.txt")))
+        Assert.False(File.Exists(Path.Combine(work, "two.txt")))
+        Assert.True(File.Exists(zip))
+    End Sub
+
+    <Fact>
+    Public Sub ZipViewer_DeletesTheSourceAndDropsItFromTheMainWindow()
+        Dim zip As String = MakeZip(Nothing)
+        ModMyzip.mainFrmTarget.lstArchives.Items.Add(zip)
+        ShowViewer(zip).cmdExtractSame.PerformClick()
+        Assert.True(File.Exists(Path.Combine(work, "two.txt")))
+        Assert.False(File.Exists(zip))
+        Assert.Empty(ModMyzip.mainFrmTarget.lstArchives.Items)
+    End Sub
+
+    <Fact>
+    Public Sub ZipViewer_AWrongPasswordSaysSoAndKeepsTheArchive()
+        Dim zip As String = MakeZip("pw123")
+        Dim answers As New Thread(Sub()
+                                      Answer("Password", "x Return")
+                                      Answer("Error", "Return")
+                                  End Sub)
+        answers.Start()
+        ShowViewer(zip).cmdExtractSame.PerformClick()
+        answers.Join()
+        Assert.True(File.Exists(zip))
+        Assert.False(File.Exists(Path.Combine(work, "one.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub ZipViewer_OpensAGzipFileAsOneEntry()
+        Dim gz As String = Path.Combine(work, "notes.txt.gz")
+        Using output As FileStream = File.Create(gz), zipper As New GZipStream(output, CompressionMode.Compress)
+            Dim plain As Byte() = System.Text.Encoding.UTF8.GetBytes("gzip text")
+            zipper.Write(plain, 0, plain.Length)
+        End Using
+        Dim viewer As frmWinExtract = ShowViewer(gz)
+        Assert.Equal({"notes.txt"}, Column(viewer.lv, 0))
+        viewer.cmdExtractSame.PerformClick()
+        Assert.Equal("gzip text", File.ReadAllText(Path.Combine(work, "notes.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub ColumnClick_SortsAscendingThenDescending()
+        Dim viewer As frmWinExtract = ShowViewer(MakeZip(Nothing))
+        Dim click As Reflection.MethodInfo = GetType(frmWinExtract).GetMethod("lv_ColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        click.Invoke(viewer, {viewer.lv, New ColumnClickEventArgs(0)})
+        Assert.Equal({"one.txt", "three.txt", "two.txt"}, Column(viewer.lv, 0))
+        click.Invoke(viewer, {viewer.lv, New ColumnClickEventArgs(0)})
+        Assert.Equal({"two.txt", "three.txt", "one.txt"}, Column(viewer.lv, 0))
+        Assert.Equal("< File", viewer.lv.Columns(0).Text)
+        viewer.Close()
+    End Sub
+
+    Private Function ShowRarViewer(ByVal rar As String) As frmRarExtract
+        Dim viewer As New frmRarExtract
+        viewer.strRarFile = rar
+        viewer.Show()
+        ' Mono raises Activated only through a window manager, which the tests run without.
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(viewer, {EventArgs.Empty})
+        For i As Integer = 1 To 50
+            Application.DoEvents()
+            If viewer.lv.Items.Count > 0 Or viewer.IsDisposed Then Exit For
+            Thread.Sleep(100)
+        Next
+        Return viewer
+    End Function
+
+    <Fact>
+    Public Sub RarViewer_ListsTheEntriesAndExtractsTheChosenOnes()
+        Dim rar As String = Path.Combine(work, "sample.rar")
+        File.Copy(Path.Combine(Root, "out", "tests", "data", "sample.rar"), rar)
+        Dim viewer As frmRarExtract = ShowRarViewer(rar)
+        Assert.Equal({"a.txt", "c.txt", "sub/b.txt"}, Column(viewer.lv, 0).Select(Function(n) n.Replace("\", "/")))
+        Assert.Equal({"6", "8", "6"}, Column(viewer.lv, 3))
+        viewer.chkAll.Checked = False
+        viewer.chkDelete.Checked = False
+        viewer.lv.Items(2).Selected = True
+        viewer.cmdExtractSame.PerformClick()
+        Assert.Equal("bravo" & vbLf, File.ReadAllText(Path.Combine(work, "sub", "b.txt")))
+        Assert.False(File.Exists(Path.Combine(work, "a.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub RarViewer_RefusesAFileThatIsNotARar()
+        Dim fake As String = Path.Combine(work, "fake.rar")
+        File.WriteAllText(fake, "not a rar")
+        Dim refusal As New Thread(Sub() Answer("Error", "Return"))
+        refusal.Start()
+        Dim viewer As frmRarExtract = ShowRarViewer(fake)
+        refusal.Join()
+        Assert.True(viewer.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub ListViewComparer_OrdersByTheColumnsTextReversedForDescending()
+        Dim a As New ListViewItem({"b", "10"})
+        Dim b As New ListViewItem({"a", "9"})
+        Assert.True(New ListViewComparer(1, SortOrder.Ascending).Compare(a, b) < 0)
+        Assert.True(New ListViewComparer(1, SortOrder.Descending).Compare(a, b) > 0)
+        Assert.True(New ListViewComparer(0, SortOrder.Ascending).Compare(a, b) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub UrlPost_ReturnsTheBodyAndStatusOrAnError()
+        Dim listener As New Net.HttpListener
+        Dim port As Integer = New Random().Next(20000, 40000)
+        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        listener.Start()
+        Dim received As String = Nothing
+        Dim server As New Thread(Sub()
+                                     Dim context As Net.HttpListenerContext = listener.GetContext()
+                                     received = New StreamReader(context.Request.InputStream).ReadToEnd()
+                                     Dim body As Byte() = Text.Encoding.UTF8.GetBytes("<key><status>1</status></key>")
+                                     context.Response.StatusCode = 202
+                                     context.Response.OutputStream.Write(body, 0, body.Length)
+                                     context.Response.Close()
+                                 End Sub)
+        server.Start()
+        Dim status As String = ""
+        Assert.Equal("<key><status>1</status></key>", modWininet.UrlPost("http://127.0.0.1:" & port & "/ost/x.php", "lic=A&appid=MZ", status, "", 80, Nothing, Nothing))
+        server.Join()
+        listener.Stop()
+        Assert.Equal("202", status)
+        Assert.Equal("lic=A&appid=MZ", received)
+        Assert.Equal("", modWininet.UrlPost("http://127.0.0.1:" & port & "/ost/x.php", "lic=A", status, "", 80, Nothing, Nothing))
+        Assert.NotEqual("", status)
+    End Sub
+
+    <Fact>
+    Public Sub IsKeyOK_RefusesAMadeUpKeyAndAnEmptyOwner()
+        Dim owner As New COwnerRegistration
+        Assert.False(owner.IsKeyOK("ABCD-EFGH-1234-5678", "Jane Doe", "SALT"))
+        Assert.False(owner.IsKeyOK("ABCD-EFGH-1234-5678", "", "SALT"))
+    End Sub
+
+End Class
