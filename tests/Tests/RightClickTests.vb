@@ -209,6 +209,15 @@ Public Class RightClickTests
     End Sub
 
     <Fact>
+    Public Sub Trial_UpgradeStartsMyzip()
+        Dim report As String = DataFile("report.txt")
+        Run(Path.Combine(app, "MelsaNor.exe"), """" & report & vbTab & """", Nothing, Sub() Click("&Upgrade"))
+        WaitWindow("You have 30 days remaining in your free trial period.")
+        Click("E&xit")
+        Assert.True(File.Exists(report))
+    End Sub
+
+    <Fact>
     Public Sub Guards_NoPathsSaysNoneIsSelected()
         Run(Path.Combine(app, "MelsaNor.exe"), "", Nothing, Sub() Answer("Error", "Return"))
     End Sub
