@@ -452,9 +452,9 @@ Module ModGeneral
         Next
 
         If index_arrZipPath > 0 And index_arrCabPath = 0 And index_arrRarPath = 0 And index_arrPath = 0 Then
-            ' The progress dialog runs modally on its own thread while extraction runs on this
-            ' one. That thread sets boolExtractProgress to False when it opens, and this branch
-            ' sets it to True after the last archive.
+            ' The progress window runs on its own thread while extraction runs on this
+            ' one. This branch sets boolExtractProgress to True after the last archive, and that
+            ' thread sets it back to False once its window has closed.
             Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
             demo.Start()
             System.Windows.Forms.Application.DoEvents()
@@ -588,29 +588,30 @@ Module ModGeneral
     End Function
 
     ''' <summary>
-    ''' Creates a fresh form each call, because a closed form cannot be shown again. ShowDialog
-    ''' blocks this thread until it closes.
+    ''' Creates a fresh form each call, because a closed form cannot be shown again, and runs it on
+    ''' this thread until it closes (under Mono a dialog would take the mouse from the job's message
+    ''' boxes). The flags are cleared then: the caller may set them before this thread runs.
     ''' </summary>
     Sub ShowNotice()
         Try
-            ProgressCompressLoading = False
-            boolCompressProgress = False
             frmProgressCompress1 = New frmProgressCompress()
-            frmProgressCompress1.ShowDialog()
+            Application.Run(frmProgressCompress1)
             frmProgressCompress1.Refresh()
         Catch ex As Exception
         Finally
+            ProgressCompressLoading = False
+            boolCompressProgress = False
         End Try
     End Sub
     ''' <summary>
-    ''' Creates a fresh form each call. ShowDialog keeps this background thread busy until the
-    ''' dialog closes.
+    ''' Creates a fresh form each call, run on this thread as in ShowNotice; once it has closed,
+    ''' the flag is cleared for the next extraction.
     ''' </summary>
     Sub ShowNoticeExtract()
-        boolExtractProgress = False
         frmProgressExtract1 = New frmProgressExtract()
-        frmProgressExtract1.ShowDialog()
+        Application.Run(frmProgressExtract1)
         frmProgressExtract1.Refresh()
+        boolExtractProgress = False
     End Sub
 
     'function to check folder of drive c:\windows

@@ -30,7 +30,6 @@ Public Class frmProgressExtract
             ProgressVal = 1
         End If
         Me.LabelProgressBar.Left = ProgressVal
-        ' Re-enabled only while boolExtractProgress is false.
         Me.Timer1.Enabled = True
     End Sub
 End Class

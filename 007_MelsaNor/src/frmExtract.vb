@@ -83,10 +83,15 @@ Public Class frmExtract
     End Function
 
     ''' <summary>
-    ''' Lists each file of the cabinet during the listing pass in Load.
+    ''' Lists each file of the cabinet during the listing pass in Load; during an extraction pass
+    ''' it declines each file that is not selected in lv.
     ''' </summary>
     Private Sub evBeforeCopyFile(ByVal k_Info As Extract.kCabinetFileInfo)
-        If showExtract Then lv.Items.Add(getDetail(k_Info))
+        If showExtract Then
+            lv.Items.Add(getDetail(k_Info))
+        Else
+            k_Info.b_Skip = Not lv.SelectedItems.Cast(Of ListViewItem).Any(Function(item) item.Text = getDetail(k_Info))
+        End If
     End Sub
 
     Private Sub cmdExtractSame_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExtractSame.Click

@@ -272,6 +272,10 @@ Public Class frmWinExtract
             Exit Sub
         End If
 
+        ' One progress window for all the chosen entries.
+        Dim progressThread As New Thread(AddressOf ShowNoticeExtract)
+        progressThread.Start()
+        System.Windows.Forms.Application.DoEvents()
         For i As Integer = 0 To cnt - 1
 
             Dim zf As ZipFile = lv.SelectedItems(i).Tag
@@ -286,17 +290,10 @@ Public Class frmWinExtract
             End If
             Try
 
-                Dim thr As New Thread(AddressOf ShowNoticeExtract)
-                thr.Start()
-                System.Windows.Forms.Application.DoEvents()
-
                 Try
                     m_oZipArchive.ExtractTo(zf, password, strTargetPath, True)
                 Catch ex As Exception
-                    mainFrmTarget.refreshApplication()
-                    boolExtractProgress = True
                     MsgBox("Password incorrect!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
-                    Me.Close()
                     Continue For
                 End Try
 
@@ -314,9 +311,6 @@ Public Class frmWinExtract
                     End If
 
                 End If
-                mainFrmTarget.refreshApplication()
-                boolExtractProgress = True
-                Me.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
                 Exit For
@@ -325,6 +319,9 @@ Public Class frmWinExtract
 
 
         Next
+        mainFrmTarget.refreshApplication()
+        boolExtractProgress = True
+        Me.Close()
 
 
     End Sub
@@ -380,6 +377,9 @@ Public Class frmWinExtract
         End If
         Dim j As Integer
 
+        Dim progressThread As New Thread(AddressOf ShowNoticeExtract)
+        progressThread.Start()
+        System.Windows.Forms.Application.DoEvents()
         For j = 0 To cnt - 1
             Dim zf As ZipFile = lv.SelectedItems(j).Tag
 
@@ -398,17 +398,10 @@ Public Class frmWinExtract
                 Dim selectedpath As String = GetPath()
                 If selectedpath = "" Then Exit For
 
-                Dim thr As New Thread(AddressOf ShowNoticeExtract)
-                thr.Start()
-                System.Windows.Forms.Application.DoEvents()
-
                 Try
                     m_oZipArchive.ExtractTo(zf, password, selectedpath, True)
                 Catch ex As Exception
-                    mainFrmTarget.refreshApplication()
-                    boolExtractProgress = True
                     MsgBox("Password incorrect!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
-                    Me.Close()
                     Continue For
                 End Try
 
@@ -422,9 +415,6 @@ Public Class frmWinExtract
 
                     End If
                 End If
-                mainFrmTarget.refreshApplication()
-                boolExtractProgress = True
-                Me.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
 
@@ -434,6 +424,9 @@ Public Class frmWinExtract
 
 
         Next
+        mainFrmTarget.refreshApplication()
+        boolExtractProgress = True
+        Me.Close()
 
     End Sub
 

@@ -12,8 +12,8 @@ Module modWininet
 
     ''' <summary>
     ''' POSTs the form data and returns the response's body, with szStatus set to the HTTP status
-    ''' code as text; on failure it returns "" with the error in szStatus. szHeaders holds
-    ''' "Name: value" lines to add.
+    ''' code as text; on failure it returns "" with the error in szStatus. The callers pass no
+    ''' headers and no user or password.
     ''' </summary>
     Public Function UrlPost(ByVal szUrl As String, ByVal szData As String, ByRef szStatus As String, ByVal szHeaders As String, ByVal nPort As Integer, ByVal szUser As String, ByVal szPassword As String) As String
         Try
@@ -22,10 +22,6 @@ Module modWininet
             Dim request As HttpWebRequest = WebRequest.Create(target.Uri)
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
-            For Each szLine As String In Split(szHeaders, vbCrLf)
-                If InStr(szLine, ":") > 0 Then request.Headers.Add(szLine)
-            Next
-            If szUser <> "" Then request.Credentials = New NetworkCredential(szUser, szPassword)
             Dim body As Byte() = Text.Encoding.UTF8.GetBytes(szData)
             Using stream As Stream = request.GetRequestStream()
                 stream.Write(body, 0, body.Length)

@@ -9,23 +9,36 @@ Public Class Extract
         ''' The file's path inside the cabinet.
         ''' </summary>
         Public s_File As String
+        ''' <summary>Set by an evBeforeCopyFile handler to decline the file.</summary>
+        Public b_Skip As Boolean
     End Class
 
     Public Event evBeforeCopyFile(ByVal k_Info As kCabinetFileInfo)
 
     ''' <summary>
-    ''' Extracts every file of the cabinet into the folder, raising evBeforeCopyFile first for
-    ''' each; a file that is not a cabinet throws.
+    ''' Extracts the files of the cabinet into the folder, raising evBeforeCopyFile first for
+    ''' each and leaving out those its handler declines; a file that is not a cabinet throws.
     ''' </summary>
     Public Sub ExtractFile(ByVal cabFile As String, ByVal folder As String)
         Dim listing As String = CabExtract("-l", cabFile)
+        Dim kept As New List(Of String)
+        Dim declined As Boolean = False
         For Each line As String In listing.Split(ControlChars.Lf)
             Dim columns As String() = line.Split("|"c)
             If columns.Length = 3 AndAlso columns(0).Trim() <> "File size" Then
-                RaiseEvent evBeforeCopyFile(New kCabinetFileInfo With {.s_File = columns(2).Trim()})
+                Dim info As New kCabinetFileInfo With {.s_File = columns(2).Trim()}
+                RaiseEvent evBeforeCopyFile(info)
+                If info.b_Skip Then declined = True Else kept.Add(info.s_File)
             End If
         Next
-        CabExtract("-q -d """ & UnixPath(folder) & """", cabFile)
+        If Not declined Then
+            CabExtract("-q -d """ & UnixPath(folder) & """", cabFile)
+        Else
+            ' cabextract takes one filter a run.
+            For Each name As String In kept
+                CabExtract("-q -F """ & name & """ -d """ & UnixPath(folder) & """", cabFile)
+            Next
+        End If
     End Sub
 
     ''' <summary>

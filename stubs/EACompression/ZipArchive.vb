@@ -135,12 +135,20 @@ Public Class ZipArchive
     End Function
 
     ''' <summary>
-    ''' Extracts every entry into the folder, overwriting what is there.
+    ''' Extracts every entry into the folder, overwriting what is there, from one opening of the
+    ''' archive.
     ''' </summary>
     Public Sub ExtractAll(ByVal folder As String, ByVal password As String)
-        For Each f As ZipFile In Files()
-            ExtractTo(f, password, folder, True)
-        Next
+        If Format = CompressionFormat.Gzip Then
+            ExtractTo(Nothing, password, folder, True)
+            Return
+        End If
+        Directory.CreateDirectory(folder)
+        Using zip As Ionic.Zip.ZipFile = Open()
+            For Each e As ZipEntry In zip.Entries
+                Extract(e, password, folder, True)
+            Next
+        End Using
     End Sub
 
     Public Sub ExtractTo(ByVal entry As ZipFile, ByVal password As String, ByVal folder As String, ByVal overwrite As Boolean)
@@ -154,12 +162,16 @@ Public Class ZipArchive
             Return
         End If
         Using zip As Ionic.Zip.ZipFile = Open()
-            Dim action As ExtractExistingFileAction = If(overwrite, ExtractExistingFileAction.OverwriteSilently, ExtractExistingFileAction.DoNotOverwrite)
-            Try
-                zip(entry.FullName).ExtractWithPassword(folder, action, password)
-            Catch ex As BadPasswordException
-                Throw New InvalidZipPasswordException("Password incorrect", ex)
-            End Try
+            Extract(zip(entry.FullName), password, folder, overwrite)
         End Using
+    End Sub
+
+    Private Shared Sub Extract(ByVal entry As ZipEntry, ByVal password As String, ByVal folder As String, ByVal overwrite As Boolean)
+        Dim action As ExtractExistingFileAction = If(overwrite, ExtractExistingFileAction.OverwriteSilently, ExtractExistingFileAction.DoNotOverwrite)
+        Try
+            entry.ExtractWithPassword(folder, action, password)
+        Catch ex As BadPasswordException
+            Throw New InvalidZipPasswordException("Password incorrect", ex)
+        End Try
     End Sub
 End Class

@@ -111,7 +111,7 @@ Public Class MyzipTests
         Assert.False(IsShown(zip))
         OpenArchive(zip, Sub() Click("Enter &License Key"), Sub() WaitWindow("Enter License Key", True), Sub() Click("&Cancel"))
         Assert.False(IsShown(zip))
-        OpenArchive(zip)
+        OpenArchive(zip, Sub() WaitWindow("This software is for evaluation purposes only and you have 30 days remaining in your free trial period."), Sub() Click("&OK"))
         WaitWindow(zip, True)
         Click("Extract To Same Folder")
         Assert.True(Eventually(Function() File.Exists(Path.Combine(data, "sub", "three.txt"))))
@@ -120,21 +120,48 @@ Public Class MyzipTests
     End Sub
 
     <Fact>
-    Public Sub CabViewer_ExtractsToAnotherFolder()
+    Public Sub ZipViewer_ExtractsTheChosenEntriesAndCloses()
+        Dim zip As String = MakeZip()
+        MainWindow()
+        OpenArchive(zip)
+        Dim viewer As String = WaitWindow(zip, True)
+        Click("Select All")
+        Click("Delete source file upon extraction")
+        Xdotool("mousemove", "--window", viewer, "40", "109", "click", "1")
+        Xdotool("keydown", "ctrl", "mousemove", "--window", viewer, "40", "142", "click", "1", "keyup", "ctrl")
+        Click("Extract To Same Folder")
+        Assert.True(Eventually(Function() File.Exists(Path.Combine(data, "sub", "three.txt"))))
+        Assert.True(File.Exists(Path.Combine(data, "one.txt")) And Not File.Exists(Path.Combine(data, "two.txt")))
+        ' No progress window stays, and the viewer closes itself, as it does after every extraction.
+        Assert.False(IsShown("Extracting") Or IsShown(zip))
+    End Sub
+
+    <Fact>
+    Public Sub CabViewer_ExtractsTheChosenFilesOrAllToAnotherFolder()
         Directory.CreateDirectory(Path.Combine(work, "src", "sub"))
-        File.WriteAllText(Path.Combine(work, "src", "a.txt"), "alpha")
-        File.WriteAllText(Path.Combine(work, "src", "sub", "b.txt"), "bravo")
-        Dim gcab As Process = Process.Start(New ProcessStartInfo("gcab", "-c " & Path.Combine(data, "pack.cab") & " a.txt sub/b.txt") With {.WorkingDirectory = Path.Combine(work, "src"), .UseShellExecute = False})
+        For Each name As String In {"a.txt", "b.txt", "sub/c.txt"}
+            File.WriteAllText(Path.Combine(work, "src", name), "text of " & name)
+        Next
+        Dim gcab As Process = Process.Start(New ProcessStartInfo("gcab", "-c " & Path.Combine(data, "pack.cab") & " a.txt b.txt sub/c.txt") With {.WorkingDirectory = Path.Combine(work, "src"), .UseShellExecute = False})
         gcab.WaitForExit()
         MainWindow()
+        OpenArchive(Path.Combine(data, "pack.cab"))
+        Dim viewer As String = WaitWindow("Extract Cab", True)
+        Click("Select All")
+        Click("Delete source file upon extraction")
+        Xdotool("mousemove", "--window", viewer, "40", "126", "click", "1")
+        Click("Extract To Same Folder")
+        Assert.True(Eventually(Function() File.Exists(Path.Combine(data, "pack", "b.txt"))))
+        Assert.Equal({"b.txt"}, Directory.GetFileSystemEntries(Path.Combine(data, "pack")).Select(AddressOf Path.GetFileName))
         OpenArchive(Path.Combine(data, "pack.cab"))
         Click("Extract To Another Folder")
         ' The folder dialog's first node is the Desktop.
         Xdotool("mousemove", "--window", WaitWindow("Browse For Folder", True), "100", "70", "click", "1")
         Click("OK")
         Dim target As String = Path.Combine(home, "Desktop", "pack")
-        Assert.True(Eventually(Function() File.Exists(Path.Combine(target, "sub", "b.txt"))))
-        Assert.Equal("alpha", File.ReadAllText(Path.Combine(target, "a.txt")))
+        Assert.True(Eventually(Function() File.Exists(Path.Combine(target, "sub", "c.txt"))))
+        Assert.Equal("text of a.txt", File.ReadAllText(Path.Combine(target, "a.txt")))
+        Assert.True(File.Exists(Path.Combine(target, "b.txt")))
     End Sub
 
     <Fact>

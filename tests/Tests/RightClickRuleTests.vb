@@ -23,19 +23,6 @@ Public Class RightClickRuleTests
     End Function
 
     <Fact>
-    Public Sub Compress_SkipsShortcutsEncryptedFilesAndEmptyItems()
-        Dim skipped As String() = {WorkFile("a.LNK"), WorkFile("b.enc"), WorkFile("c.Enx"), WorkFile("empty.txt", ""), Path.Combine(work, "EmptyDir")}
-        Directory.CreateDirectory(skipped(4))
-        Dim packed As String = WorkFile("keep.txt")
-        ModGeneral.frm_report.ListView1.Items.Clear()
-        For Each item As String In skipped.Concat({packed})
-            ModCompress.CompressWithoutPassword(item)
-        Next
-        Assert.Equal(skipped, ModGeneral.frm_report.ListView1.Items.Cast(Of Windows.Forms.ListViewItem).Select(Function(i) i.Text))
-        Assert.Equal({"keep.zip"}, Directory.GetFiles(work, "*.zip").Select(AddressOf Path.GetFileName))
-    End Sub
-
-    <Fact>
     Public Sub CheckStatus_SortsTheSelectionByExtension()
         Dim zip As String = WorkFile("a.zip")
         Dim cab As String = WorkFile("b.cab")
@@ -83,12 +70,19 @@ Public Class RightClickRuleTests
 
     <Fact>
     Public Sub StringTables_GiveEmptyForWhatIsMissing()
-        ModGeneral.szLangid = "7777"
-        ModLoadResLicense.InitLibraryA()
-        ModLoadResLicense.InitLicense()
-        Assert.Equal("", ModLoadResLicense.LoadAString(300))
-        Assert.Equal("", ModLoadResLicense.LoadLicString(102))
-        Assert.Equal("0409 English", ModLoadResLicense.Load999String(Built("001_MelsaNor", "langfile0409.resx")))
+        Dim saved As String = ModGeneral.szLangid
+        Try
+            ModGeneral.szLangid = "7777"
+            ModLoadResLicense.InitLibraryA()
+            ModLoadResLicense.InitLicense()
+            Assert.Equal("", ModLoadResLicense.LoadAString(300))
+            Assert.Equal("", ModLoadResLicense.LoadLicString(102))
+            Assert.Equal("0409 English", ModLoadResLicense.Load999String(Built("001_MelsaNor", "langfile0409.resx")))
+        Finally
+            ModGeneral.szLangid = saved
+            ModLoadResLicense.InitLibraryA()
+            ModLoadResLicense.InitLicense()
+        End Try
     End Sub
 
 End Class

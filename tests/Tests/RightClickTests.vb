@@ -87,7 +87,7 @@ Public Class RightClickTests
 
     <Fact>
     Public Sub Compress_ListsShortcutsEncryptedEmptyFilesAndEmptyFoldersInResults()
-        Dim skipped As String() = {DataFile("a.lnk"), DataFile("b.enc"), DataFile("c.enx"), DataFile("empty.txt", "")}
+        Dim skipped As String() = {DataFile("a.LNK"), DataFile("b.enc"), DataFile("c.Enx"), DataFile("empty.txt", "")}
         Directory.CreateDirectory(Path.Combine(data, "Empty"))
         RightClick(skipped.Concat({Path.Combine(data, "Empty")}).ToArray(), Sub() Click("OK"), Sub() WaitWindow("Results", True), Sub() Click("Close"))
         Assert.Empty(Directory.GetFiles(data, "*.zip"))

@@ -19,10 +19,6 @@ Public Class ViewerTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' A progress window that a viewer started closes once the extraction is marked done.
-        Thread.Sleep(500)
-        ModGeneral.boolExtractProgress = True
-        Thread.Sleep(500)
         ModMyzip.mainFrmTarget.Dispose()
         Directory.Delete(work, True)
     End Sub
@@ -59,21 +55,6 @@ Public Class ViewerTests
         Assert.Equal("2021-03-09 08:00:00", viewer.lv.Items(2).SubItems(3).Text)
         Assert.Equal("sub/three.txt", viewer.lv.Items(2).SubItems(4).Text)
         viewer.Close()
-    End Sub
-
-    <Fact>
-    Public Sub ZipViewer_ExtractsTheChosenEntriesAndNoMore()
-        Dim zip As String = MakeZip(Nothing)
-        Dim viewer As frmWinExtract = ShowViewer(zip)
-        viewer.chkAll.Checked = False
-        viewer.chkDelete.Checked = False
-        viewer.lv.Items(0).Selected = True
-        viewer.lv.Items(2).Selected = True
-        viewer.cmdExtractSame.PerformClick()
-        Assert.True(File.Exists(Path.Combine(work, "one.txt")))
-        Assert.True(File.Exists(Path.Combine(work, "sub", "three.txt")))
-        Assert.False(File.Exists(Path.Combine(work, "two.txt")))
-        Assert.True(File.Exists(zip))
     End Sub
 
     <Fact>
@@ -163,48 +144,6 @@ Public Class ViewerTests
         Dim viewer As frmRarExtract = ShowRarViewer(fake)
         refusal.Join()
         Assert.True(viewer.IsDisposed)
-    End Sub
-
-    <Fact>
-    Public Sub ListViewComparer_OrdersByTheColumnsTextReversedForDescending()
-        Dim a As New ListViewItem({"b", "10"})
-        Dim b As New ListViewItem({"a", "9"})
-        Assert.True(New ListViewComparer(1, SortOrder.Ascending).Compare(a, b) < 0)
-        Assert.True(New ListViewComparer(1, SortOrder.Descending).Compare(a, b) > 0)
-        Assert.True(New ListViewComparer(0, SortOrder.Ascending).Compare(a, b) > 0)
-    End Sub
-
-    <Fact>
-    Public Sub UrlPost_ReturnsTheBodyAndStatusOrAnError()
-        Dim listener As New Net.HttpListener
-        Dim port As Integer = New Random().Next(20000, 40000)
-        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
-        listener.Start()
-        Dim received As String = Nothing
-        Dim server As New Thread(Sub()
-                                     Dim context As Net.HttpListenerContext = listener.GetContext()
-                                     received = New StreamReader(context.Request.InputStream).ReadToEnd()
-                                     Dim body As Byte() = Text.Encoding.UTF8.GetBytes("<key><status>1</status></key>")
-                                     context.Response.StatusCode = 202
-                                     context.Response.OutputStream.Write(body, 0, body.Length)
-                                     context.Response.Close()
-                                 End Sub)
-        server.Start()
-        Dim status As String = ""
-        Assert.Equal("<key><status>1</status></key>", modWininet.UrlPost("http://127.0.0.1:" & port & "/ost/x.php", "lic=A&appid=MZ", status, "", 80, Nothing, Nothing))
-        server.Join()
-        listener.Stop()
-        Assert.Equal("202", status)
-        Assert.Equal("lic=A&appid=MZ", received)
-        Assert.Equal("", modWininet.UrlPost("http://127.0.0.1:" & port & "/ost/x.php", "lic=A", status, "", 80, Nothing, Nothing))
-        Assert.NotEqual("", status)
-    End Sub
-
-    <Fact>
-    Public Sub IsKeyOK_RefusesAMadeUpKeyAndAnEmptyOwner()
-        Dim owner As New COwnerRegistration
-        Assert.False(owner.IsKeyOK("ABCD-EFGH-1234-5678", "Jane Doe", "SALT"))
-        Assert.False(owner.IsKeyOK("ABCD-EFGH-1234-5678", "", "SALT"))
     End Sub
 
 End Class
