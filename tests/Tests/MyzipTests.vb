@@ -132,7 +132,7 @@ Public Class MyzipTests
         Click("Extract To Same Folder")
         Assert.True(Eventually(Function() File.Exists(Path.Combine(data, "sub", "three.txt"))))
         Assert.True(File.Exists(Path.Combine(data, "one.txt")) And Not File.Exists(Path.Combine(data, "two.txt")))
-        ' No progress window stays, and the viewer closes itself, as it does after every extraction.
+        ' No progress window stays, and the viewer closes itself.
         Assert.False(IsShown("Extracting") Or IsShown(zip))
     End Sub
 

@@ -19,6 +19,7 @@ Public Class ViewerTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Assert.True(Eventually(Function() Not ModGeneral.boolExtractProgress), "a progress window stayed open")
         ModMyzip.mainFrmTarget.Dispose()
         Directory.Delete(work, True)
     End Sub
