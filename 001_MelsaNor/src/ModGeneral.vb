@@ -452,9 +452,9 @@ Module ModGeneral
         Next
 
         If index_arrZipPath > 0 And index_arrCabPath = 0 And index_arrRarPath = 0 And index_arrPath = 0 Then
-            ' The progress window runs on its own thread while extraction runs on this
-            ' one. This branch sets boolExtractProgress to True after the last archive, and that
-            ' thread sets it back to False once its window has closed.
+            ' The progress window runs on its own thread while extraction runs on this one. This
+            ' branch sets boolExtractProgress to True after the last archive, and that thread sets
+            ' it back to False once its window has closed.
             Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
             demo.Start()
             System.Windows.Forms.Application.DoEvents()
