@@ -273,6 +273,7 @@ Public Class frmWinExtract
         End If
 
         ' One progress window for all the chosen entries.
+        Dim extracted As Integer = 0
         Dim progressThread As New Thread(AddressOf ShowNoticeExtract)
         progressThread.Start()
         System.Windows.Forms.Application.DoEvents()
@@ -296,21 +297,8 @@ Public Class frmWinExtract
                     MsgBox("Password incorrect!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
                     Continue For
                 End Try
+                extracted += 1
 
-
-                If chkDelete.Checked Then
-
-                    ' The source is deleted only when every listed entry is selected. Otherwise
-                    ' message 561 is shown instead.
-                    If (lv.Items.Count = lv.SelectedItems.Count) Then
-                        Dim fiSourceFile As FileInfo = New FileInfo(strWinFile)
-                        fiSourceFile.Delete()
-                    Else
-                        MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
-
-                    End If
-
-                End If
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
                 Exit For
@@ -319,6 +307,17 @@ Public Class frmWinExtract
 
 
         Next
+        If chkDelete.Checked Then
+
+            ' The source is deleted only when every listed entry was selected and extracted. When
+            ' not every entry was selected, message 561 is shown once instead.
+            If extracted = lv.Items.Count Then
+                Dim fiSourceFile As FileInfo = New FileInfo(strWinFile)
+                fiSourceFile.Delete()
+            ElseIf cnt < lv.Items.Count Then
+                MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
+            End If
+        End If
         mainFrmTarget.refreshApplication()
         boolExtractProgress = True
         Me.Close()
@@ -377,6 +376,7 @@ Public Class frmWinExtract
         End If
         Dim j As Integer
 
+        Dim extracted As Integer = 0
         Dim progressThread As New Thread(AddressOf ShowNoticeExtract)
         progressThread.Start()
         System.Windows.Forms.Application.DoEvents()
@@ -404,17 +404,7 @@ Public Class frmWinExtract
                     MsgBox("Password incorrect!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
                     Continue For
                 End Try
-
-                If chkDelete.Checked Then
-
-                    If (lv.Items.Count = lv.SelectedItems.Count) Then
-                        Dim fiSourceFile As FileInfo = New FileInfo(strWinFile)
-                        fiSourceFile.Delete()
-                    Else
-                        MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
-
-                    End If
-                End If
+                extracted += 1
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
 
@@ -424,6 +414,17 @@ Public Class frmWinExtract
 
 
         Next
+        If chkDelete.Checked Then
+
+            ' The source is deleted only when every listed entry was selected and extracted. When
+            ' not every entry was selected, message 561 is shown once instead.
+            If extracted = lv.Items.Count Then
+                Dim fiSourceFile As FileInfo = New FileInfo(strWinFile)
+                fiSourceFile.Delete()
+            ElseIf cnt < lv.Items.Count Then
+                MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
+            End If
+        End If
         mainFrmTarget.refreshApplication()
         boolExtractProgress = True
         Me.Close()

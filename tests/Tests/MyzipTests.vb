@@ -134,6 +134,15 @@ Public Class MyzipTests
         Assert.True(File.Exists(Path.Combine(data, "one.txt")) And Not File.Exists(Path.Combine(data, "two.txt")))
         ' No progress window stays, and the viewer closes itself.
         Assert.False(IsShown("Extracting") Or IsShown(zip))
+        ' Every entry chosen by hand, with Delete ticked, writes every file and removes the archive.
+        OpenArchive(zip)
+        viewer = WaitWindow(zip, True)
+        Click("Select All")
+        Xdotool("mousemove", "--window", viewer, "40", "109", "click", "1")
+        Xdotool("keydown", "ctrl", "mousemove", "--window", viewer, "40", "125", "click", "1", "mousemove", "--window", viewer, "40", "142", "click", "1", "keyup", "ctrl")
+        Click("Extract To Same Folder")
+        Assert.True(Eventually(Function() Not File.Exists(zip)))
+        Assert.True(File.Exists(Path.Combine(data, "two.txt")))
     End Sub
 
     <Fact>
