@@ -307,17 +307,7 @@ Public Class frmWinExtract
 
 
         Next
-        If chkDelete.Checked Then
-
-            ' The source is deleted only when every listed entry was selected and extracted. When
-            ' not every entry was selected, message 561 is shown once instead.
-            If extracted = lv.Items.Count Then
-                Dim fiSourceFile As FileInfo = New FileInfo(strWinFile)
-                fiSourceFile.Delete()
-            ElseIf cnt < lv.Items.Count Then
-                MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
-            End If
-        End If
+        DeleteSource(extracted, cnt)
         mainFrmTarget.refreshApplication()
         boolExtractProgress = True
         Me.Close()
@@ -414,10 +404,19 @@ Public Class frmWinExtract
 
 
         Next
-        If chkDelete.Checked Then
+        DeleteSource(extracted, cnt)
+        mainFrmTarget.refreshApplication()
+        boolExtractProgress = True
+        Me.Close()
 
-            ' The source is deleted only when every listed entry was selected and extracted. When
-            ' not every entry was selected, message 561 is shown once instead.
+    End Sub
+
+    ''' <summary>
+    ''' With Delete ticked, deletes the source only when every listed entry was selected and
+    ''' extracted. When not every entry was selected, message 561 is shown instead.
+    ''' </summary>
+    Private Sub DeleteSource(ByVal extracted As Integer, ByVal cnt As Integer)
+        If chkDelete.Checked Then
             If extracted = lv.Items.Count Then
                 Dim fiSourceFile As FileInfo = New FileInfo(strWinFile)
                 fiSourceFile.Delete()
@@ -425,10 +424,6 @@ Public Class frmWinExtract
                 MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
             End If
         End If
-        mainFrmTarget.refreshApplication()
-        boolExtractProgress = True
-        Me.Close()
-
     End Sub
 
 End Class
