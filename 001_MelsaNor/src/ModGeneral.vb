@@ -156,11 +156,12 @@ Module ModGeneral
             End If
 
         Catch ex As Exception
-            ' Any unhandled error releases the licence and library handles and closes the splash
-            ' form.
+            ' Any unhandled error releases the licence and library handles, closes the splash
+            ' form and shows the error.
             KillLicense()
             KillLibraryA()
             frmProgress.Close()
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
         End Try
     End Sub
     ''' <summary>

@@ -29,7 +29,7 @@ Public Class clsEncDecString
         vstrTextToBeEncrypted = StripNullCharacters(vstrTextToBeEncrypted)
 
         'Convert the string into a byte array
-        bytBuffer = Encoding.ASCII.GetBytes(vstrTextToBeEncrypted.ToCharArray)
+        bytBuffer = Encoding.UTF8.GetBytes(vstrTextToBeEncrypted.ToCharArray)
 
         intLength = Len(vstrEncryptionKey)
         'if the key is too long, shorten it
@@ -132,13 +132,15 @@ Public Class clsEncDecString
 
 
             objCryptoStream.Read(bytBuffer, 0, bytBuffer.Length)
+            ' Read has already transformed the final block, so this throws NotSupportedException,
+            ' which the Catch takes; a wrong key's CryptographicException goes to the caller.
             objCryptoStream.FlushFinalBlock()
 
             objMemoryStream.Close()
             objCryptoStream.Close()
-        Catch
+        Catch ex As NotSupportedException
         End Try
-        Return StripNullCharacters(Encoding.ASCII.GetString(bytBuffer))
+        Return StripNullCharacters(Encoding.UTF8.GetString(bytBuffer))
 
 
     End Function
@@ -155,7 +157,7 @@ Public Class clsEncDecString
         strStringWithOutNulls = vstrStringWithNulls
 
         Do While intPosition > 0
-            intPosition = InStr(intPosition, vstrStringWithNulls, vbNullChar)
+            intPosition = InStr(intPosition, strStringWithOutNulls, vbNullChar)
 
             If intPosition > 0 Then
                 strStringWithOutNulls = Left$(strStringWithOutNulls, intPosition - 1) & Right$(strStringWithOutNulls, Len(strStringWithOutNulls) - intPosition)

@@ -60,7 +60,7 @@ Module ModZipExtract
             Next
             Call STWipe(strPath)
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
 
         End Try
     End Function

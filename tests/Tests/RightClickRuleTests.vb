@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Security.Cryptography
 Imports System.Threading
 Imports Microsoft.Win32
 Imports MelsaNor
@@ -83,6 +84,14 @@ Public Class RightClickRuleTests
             ModLoadResLicense.InitLibraryA()
             ModLoadResLicense.InitLicense()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub EncDecString_RoundTripsAccentedTextAndRefusesAWrongKey()
+        Dim coder As New clsEncDecString
+        Dim cipher As String = coder.EncryptString128Bit("Café déjà vu", "key")
+        Assert.Equal("Café déjà vu", coder.DecryptString128Bit(cipher, "key"))
+        Assert.ThrowsAny(Of CryptographicException)(Function() coder.DecryptString128Bit(cipher, "other key"))
     End Sub
 
 End Class
