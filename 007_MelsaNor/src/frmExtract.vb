@@ -294,9 +294,11 @@ Public Class frmExtract
             End If
 
         Catch exp As Exception
+            ' A failure closes the progress window and shows the error; the viewer stays open.
+            boolExtractProgress = True
+            MsgBox(exp.Message)
         Finally
-            ' The Catch is empty, so failures close nothing and show no message. The main form is
-            ' still refreshed, also after each Exit Sub.
+            ' The main form is refreshed, also after each Exit Sub.
             mainFrmTarget.refreshApplication()
         End Try
     End Sub
@@ -332,11 +334,16 @@ Public Class frmExtract
                     Dim tmpMe As String
                     Dim tmpSavePath As String
                     If tmpPos > 1 Then
+                        ' A cancelled folder dialog gives "", and the handler leaves before
+                        ' anything is started, extracted or deleted.
+                        tmpMe = GetPath()
+                        If tmpMe = "" Then Exit Sub
                         progressThread.Start()
                         Application.DoEvents()
-                        cabFile.ExtractFile((strCabFile), (GetPath))
+                        cabFile.ExtractFile((strCabFile), (tmpMe))
                     Else
                         tmpMe = GetPath()
+                        If tmpMe = "" Then Exit Sub
                         ' A drive root from FolderBrowserDialog already ends in "\" ("C:\"), while
                         ' other folders do not, so the separator is added only when it is missing.
                         If Strings.Right(tmpMe, 1) <> "\" Then
@@ -384,11 +391,14 @@ Public Class frmExtract
                     Dim tmpMe As String
                     Dim tmpSavePath As String
                     If tmpPos > 1 Then
+                        tmpMe = GetPath()
+                        If tmpMe = "" Then Exit Sub
                         progressThread.Start()
                         Application.DoEvents()
-                        cabFile.ExtractFile((strCabFile), (GetPath))
+                        cabFile.ExtractFile((strCabFile), (tmpMe))
                     Else
                         tmpMe = GetPath()
+                        If tmpMe = "" Then Exit Sub
                         If Strings.Right(tmpMe, 1) <> "\" Then
                             tmpMe = tmpMe & "\"
                         End If
@@ -439,11 +449,14 @@ Public Class frmExtract
                 Dim tmpMe As String
                 Dim tmpSavePath As String
                 If tmpPos > 1 Then
+                    tmpMe = GetPath()
+                    If tmpMe = "" Then Exit Sub
                     progressThread.Start()
                     Application.DoEvents()
-                    cabFile.ExtractFile((strCabFile), (GetPath))
+                    cabFile.ExtractFile((strCabFile), (tmpMe))
                 Else
                     tmpMe = GetPath()
+                    If tmpMe = "" Then Exit Sub
                     If Strings.Right(tmpMe, 1) <> "\" Then
                         tmpMe = tmpMe & "\"
                     End If
@@ -487,11 +500,14 @@ Public Class frmExtract
                 Dim tmpMe As String
                 Dim tmpSavePath As String
                 If tmpPos > 1 Then
+                    tmpMe = GetPath()
+                    If tmpMe = "" Then Exit Sub
                     progressThread.Start()
                     Application.DoEvents()
-                    cabFile.ExtractFile((strCabFile), (GetPath))
+                    cabFile.ExtractFile((strCabFile), (tmpMe))
                 Else
                     tmpMe = GetPath()
+                    If tmpMe = "" Then Exit Sub
                     If Strings.Right(tmpMe, 1) <> "\" Then
                         tmpMe = tmpMe & "\"
                     End If
@@ -514,6 +530,8 @@ Public Class frmExtract
             End If
 
         Catch exp As Exception
+            boolExtractProgress = True
+            MsgBox(exp.Message)
         Finally
             mainFrmTarget.refreshApplication()
         End Try

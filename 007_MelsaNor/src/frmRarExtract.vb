@@ -172,6 +172,8 @@ Partial Class frmRarExtract
                     Exit Sub
             End Select
         Catch ex As Exception
+            ' The flag closes the progress window that the extraction started.
+            boolExtractProgress = True
             MsgBox(ex.Message)
         End Try
     End Sub

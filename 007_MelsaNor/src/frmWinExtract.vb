@@ -222,11 +222,9 @@ Public Class frmWinExtract
         Dim password As String = ""
 
         If chkAll.Checked Then
-            ' With Select All, only the first entry's Encrypted flag decides whether a password is
-            ' asked, and that one password is used for the whole archive.
-            Dim zf As ZipFile = lv.Items(0).Tag
-
-            If zf.Encrypted Then
+            ' With Select All, a password is asked when any entry is encrypted, and that one
+            ' password is used for the whole archive.
+            If lv.Items.Cast(Of ListViewItem).Any(Function(item) CType(item.Tag, ZipFile).Encrypted) Then
 
                 password = InputBoxPassword(strWinFile)
                 ' An empty answer from the password box counts as cancel.
@@ -242,13 +240,13 @@ Public Class frmWinExtract
             System.Windows.Forms.Application.DoEvents()
             Try
 
-                ' Any exception here is reported as a wrong password, and the dialog closes
-                ' without deleting the source.
+                ' A wrong password is reported as such and any other error with its own message,
+                ' and the dialog closes without deleting the source.
                 m_oZipArchive.ExtractAll(strTargetPath, password)
             Catch ex As Exception
                 mainFrmTarget.refreshApplication()
                 boolExtractProgress = True
-                MsgBox("Password incorrect!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
+                MsgBox(If(TypeOf ex Is InvalidZipPasswordException, "Password incorrect!", ex.Message), MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
                 Me.Close()
                 Exit Sub
             End Try
@@ -294,7 +292,7 @@ Public Class frmWinExtract
                 Try
                     m_oZipArchive.ExtractTo(zf, password, strTargetPath, True)
                 Catch ex As Exception
-                    MsgBox("Password incorrect!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
+                    MsgBox(If(TypeOf ex Is InvalidZipPasswordException, "Password incorrect!", ex.Message), MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
                     Continue For
                 End Try
                 extracted += 1
@@ -319,9 +317,7 @@ Public Class frmWinExtract
         Dim cnt As Integer = lv.SelectedItems.Count
         Dim password As String = ""
         If chkAll.Checked Then
-            Dim zf As ZipFile = lv.Items(0).Tag
-
-            If zf.Encrypted Then
+            If lv.Items.Cast(Of ListViewItem).Any(Function(item) CType(item.Tag, ZipFile).Encrypted) Then
 
                 password = InputBoxPassword(strWinFile)
                 If password <> "" Then
@@ -343,7 +339,7 @@ Public Class frmWinExtract
             Catch ex As Exception
                 mainFrmTarget.refreshApplication()
                 boolExtractProgress = True
-                MsgBox("Password incorrect!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
+                MsgBox(If(TypeOf ex Is InvalidZipPasswordException, "Password incorrect!", ex.Message), MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
                 Me.Close()
                 Exit Sub
             End Try
@@ -391,7 +387,7 @@ Public Class frmWinExtract
                 Try
                     m_oZipArchive.ExtractTo(zf, password, selectedpath, True)
                 Catch ex As Exception
-                    MsgBox("Password incorrect!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
+                    MsgBox(If(TypeOf ex Is InvalidZipPasswordException, "Password incorrect!", ex.Message), MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
                     Continue For
                 End Try
                 extracted += 1

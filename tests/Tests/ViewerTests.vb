@@ -27,6 +27,8 @@ Public Class ViewerTests
     Private Function MakeZip(ByVal password As String) As String
         Dim zip As String = Path.Combine(work, "pack.zip")
         Using z As New Ionic.Zip.ZipFile
+            ' With a password, a plain folder entry comes first.
+            If password IsNot Nothing Then z.AddDirectoryByName("docs")
             z.Password = password
             For Each name As String In {"one.txt", "two.txt", "sub/three.txt"}
                 z.AddEntry(name, System.Text.Encoding.ASCII.GetBytes("content of " & name)).LastModified = New DateTime(2021, 3, 9, 8, 0, 0)
@@ -69,7 +71,7 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
-    Public Sub ZipViewer_AWrongPasswordSaysSoAndKeepsTheArchive()
+    Public Sub ZipViewer_AsksForThePasswordAndAWrongOneKeepsTheArchive()
         Dim zip As String = MakeZip("pw123")
         Dim answers As New Thread(Sub()
                                       Answer("Password", "x Return")
@@ -80,6 +82,23 @@ Public Class ViewerTests
         answers.Join()
         Assert.True(File.Exists(zip))
         Assert.False(File.Exists(Path.Combine(work, "one.txt")))
+        answers = New Thread(Sub() Answer("Password", "p w 1 2 3 Return"))
+        answers.Start()
+        ShowViewer(zip).cmdExtractSame.PerformClick()
+        answers.Join()
+        Assert.Equal("content of one.txt", File.ReadAllText(Path.Combine(work, "one.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub ZipViewer_SelectAllOnAnEmptyArchiveClosesTheViewer()
+        Dim zip As String = Path.Combine(work, "empty.zip")
+        Using z As New Ionic.Zip.ZipFile
+            z.Save(zip)
+        End Using
+        Dim viewer As frmWinExtract = ShowViewer(zip)
+        viewer.chkDelete.Checked = False
+        viewer.cmdExtractSame.PerformClick()
+        Assert.True(viewer.IsDisposed)
     End Sub
 
     <Fact>
@@ -104,6 +123,33 @@ Public Class ViewerTests
         click.Invoke(viewer, {viewer.lv, New ColumnClickEventArgs(0)})
         Assert.Equal({"two.txt", "three.txt", "one.txt"}, Column(viewer.lv, 0))
         Assert.Equal("< File", viewer.lv.Columns(0).Text)
+        viewer.Close()
+    End Sub
+
+    Private Function NoProgressWindow() As Boolean
+        Return Eventually(Function() Xdotool("search", "--onlyvisible", "--name", "^Extracting$").Trim() = "")
+    End Function
+
+    <Fact>
+    Public Sub CabViewer_KeepsTheArchiveWhenTheFolderIsCancelledOrTheExtractionFails()
+        File.WriteAllText(Path.Combine(work, "a.txt"), "alpha")
+        Process.Start(New ProcessStartInfo("gcab", "-c pack.cab a.txt") With {.WorkingDirectory = work, .UseShellExecute = False}).WaitForExit()
+        Dim cab As String = Path.Combine(work, "pack.cab")
+        Dim viewer As New frmExtract With {.strCabFile = cab}
+        viewer.Show()
+        Dim cancel As New Thread(Sub() Click("Cancel"))
+        cancel.Start()
+        viewer.cmdExtract.PerformClick()
+        cancel.Join()
+        Assert.True(File.Exists(cab))
+        ' A file where the archive's folder would go makes the extraction fail.
+        File.WriteAllText(Path.Combine(work, "pack"), "")
+        Dim failure As New Thread(Sub() Answer("myzip", "Return"))
+        failure.Start()
+        viewer.cmdExtractSame.PerformClick()
+        failure.Join()
+        Assert.True(File.Exists(cab))
+        Assert.True(NoProgressWindow())
         viewer.Close()
     End Sub
 
@@ -134,6 +180,30 @@ Public Class ViewerTests
         viewer.cmdExtractSame.PerformClick()
         Assert.Equal("bravo" & vbLf, File.ReadAllText(Path.Combine(work, "sub", "b.txt")))
         Assert.False(File.Exists(Path.Combine(work, "a.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub RarViewer_AFailedExtractionToAnotherFolderClosesTheProgress()
+        Dim rar As String = Path.Combine(work, "sample.rar")
+        File.Copy(Path.Combine(Root, "out", "tests", "data", "sample.rar"), rar)
+        ' The folder dialog's first node, the Desktop, is the work folder, where a file "sub"
+        ' stands in the way of the archive's folder.
+        File.WriteAllText(Path.Combine(work, "sub"), "")
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", work)
+        Try
+            Dim steps As New Thread(Sub()
+                                        Xdotool("mousemove", "--window", WaitWindow("Browse For Folder", True), "100", "70", "click", "1")
+                                        Click("OK")
+                                        Answer("myzip", "Return")
+                                    End Sub)
+            steps.Start()
+            ShowRarViewer(rar).cmdExtract.PerformClick()
+            steps.Join()
+        Finally
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Nothing)
+        End Try
+        Assert.True(File.Exists(rar))
+        Assert.True(NoProgressWindow())
     End Sub
 
     <Fact>
