@@ -97,7 +97,7 @@ Module ModGeneral
             End If
             oProcess.Start()
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString)
         End Try
     End Sub
     Public Function FileExists(ByVal FileFullPath As String) As Boolean

@@ -47,6 +47,7 @@ Module ModGeneral
             Next
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Uninstall")
         End Try
     End Sub
     Public Function FileExists(ByVal FileFullPath As String) As Boolean

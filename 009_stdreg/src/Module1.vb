@@ -5,11 +5,6 @@ Module Module1
 
     Sub main()
         Dim Reg1, Reg2, Reg3, Reg4, Reg5 As RegistryKey
-        Reg1 = Registry.ClassesRoot.OpenSubKey("*\shellex\ContextMenuHandlers", True)
-        Reg2 = Registry.ClassesRoot.OpenSubKey("Directory\shellex\ContextMenuHandlers", True)
-        Reg3 = Registry.LocalMachine.OpenSubKey("Software", True)
-        Reg4 = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
-        Reg5 = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
         Dim MyDI As DirectoryInfo
 
         Dim sr As StreamReader
@@ -17,6 +12,13 @@ Module Module1
         Dim sTmpDir As String
 
         Try
+            ' Opened inside the Try, so that a user without the rights to write them gets the
+            ' message below.
+            Reg1 = Registry.ClassesRoot.OpenSubKey("*\shellex\ContextMenuHandlers", True)
+            Reg2 = Registry.ClassesRoot.OpenSubKey("Directory\shellex\ContextMenuHandlers", True)
+            Reg3 = Registry.LocalMachine.OpenSubKey("Software", True)
+            Reg4 = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
+            Reg5 = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
             ' The first line of stfileloc.stp names the install folder; without the file the
             ' helper ends silently.
             If FileExists(Application.StartupPath & "\stfileloc.stp") = False Then
@@ -43,7 +45,7 @@ Module Module1
             ' This stays empty when the temp folder is not found, so the copies below are skipped.
             sTmpDir = ""
 
-            MyDI = New System.IO.DirectoryInfo("C:\Documents and Settings\" & Environment.UserName & "\Local Settings\Temp")
+            MyDI = New System.IO.DirectoryInfo(Path.GetTempPath().TrimEnd(Path.DirectorySeparatorChar))
 
             If FileExists(Application.StartupPath & "\RemSTPrograms.exe") = False Then
                 MsgBox(Application.StartupPath & "\RemSTPrograms.exe missing. Uninstall can't proceed.", MsgBoxStyle.Critical)
@@ -108,8 +110,8 @@ Module Module1
             MsgBox("You have to restart your PC for MelsaNor uninstallation to be completed.", MsgBoxStyle.Information, "Uninstallation MelsaNor")
 
         Catch ex As Exception
-            ' This also catches the case where a key above was not found, because OpenSubKey then
-            ' returns Nothing.
+            ' This also catches a key above that could not be opened for writing, and one that was
+            ' not found, because OpenSubKey then returns Nothing.
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Uninstallation MelsaNor")
         End Try
     End Sub

@@ -49,7 +49,8 @@ Public Class HelperProgramTests
         Install("009_stdreg", bin)
         Install("005_RemMelsaNorShortcut", bin)
         File.WriteAllText(Path.Combine(bin, "MelsaNorRC.dll"), "")
-        Run(Path.Combine(bin, "myCtMenu.exe"), """" & work & """", home)
+        ' The unregistering batch file cannot run here, and the uninstall says so.
+        Run(Path.Combine(bin, "myCtMenu.exe"), """" & work & """", home, Sub() Answer("myCtMenu", "Return"))
         Assert.Equal("regsvr32 /s /u """ & bin & "\MelsaNorRC.dll""", File.ReadAllText(Path.Combine(bin, "regsvrUBat.bat")).Trim())
         Assert.Equal(work, File.ReadAllText(Path.Combine(bin, "stfileloc.stp")).Trim())
         Assert.True(Eventually(Function() Not File.Exists(shortcut)))
@@ -124,13 +125,23 @@ Public Class HelperProgramTests
     <Fact>
     Public Sub Stdreg_RemovesTheHandlerKeysAndLicenceCheckersAndSchedulesTheRemover()
         Dim bin As String = StdregFolder(True)
-        Run(Path.Combine(bin, "stdreg.exe"), "", Nothing, Sub() Answer("Uninstallation MelsaNor", "Return"))
+        Dim temp As String = Path.Combine(work, "temp")
+        Directory.CreateDirectory(temp)
+        Dim savedTemp As String = Environment.GetEnvironmentVariable("TMPDIR")
+        Environment.SetEnvironmentVariable("TMPDIR", temp)
+        Try
+            Run(Path.Combine(bin, "stdreg.exe"), "", Nothing, Sub() Answer("Uninstallation MelsaNor", "Return"))
+        Finally
+            Environment.SetEnvironmentVariable("TMPDIR", savedTemp)
+        End Try
         Assert.Null(RegValue(Registry.ClassesRoot, FileHandler, ""))
         Assert.Null(RegValue(Registry.ClassesRoot, FolderHandler, ""))
         Assert.Null(RegValue(Registry.LocalMachine, "Software\MelsaNorRC", ""))
         Assert.Null(RegValue(Registry.CurrentUser, RunKey, "STChkmyzipLic"))
         Assert.Null(RegValue(Registry.CurrentUser, RunKey, "STChkMyEncoderLic"))
-        Assert.NotNull(RegValue(Registry.CurrentUser, RunKey, "RemSTPrograms"))
+        ' The Run value starts the remover's copy in the temp folder.
+        Assert.True(File.Exists(RegValue(Registry.CurrentUser, RunKey, "RemSTPrograms")))
+        Assert.True(File.Exists(Path.Combine(temp, "stfileloc.stp")))
     End Sub
 
     <Fact>
