@@ -2,9 +2,10 @@ Public Class frmProgressExtract
     Dim ProgressVal As Integer = 1
 
     Private Sub frmProgressExtract_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' If extraction already finished, close before showing.
+        ' If extraction already finished, the first tick closes the form: under Mono, a Close
+        ' during Load leaves it among the open forms, and myzip.exe would not end.
         If boolExtractProgress = True Then
-            Me.Close()
+            Me.Timer1.Enabled = True
             Exit Sub
         End If
         Application.DoEvents()

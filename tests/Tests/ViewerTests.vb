@@ -99,6 +99,8 @@ Public Class ViewerTests
         viewer.chkDelete.Checked = False
         viewer.cmdExtractSame.PerformClick()
         Assert.True(viewer.IsDisposed)
+        ' The progress window, loaded after the extraction ended, leaves the open forms.
+        Assert.True(Eventually(Function() Not Application.OpenForms.OfType(Of frmProgressExtract).Any()))
     End Sub
 
     <Fact>
