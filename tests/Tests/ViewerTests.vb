@@ -192,6 +192,7 @@ Public Class ViewerTests
         ' stands in the way of the archive's folder.
         File.WriteAllText(Path.Combine(work, "sub"), "")
         Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", work)
+        Dim viewer As frmRarExtract = ShowRarViewer(rar)
         Try
             Dim steps As New Thread(Sub()
                                         Xdotool("mousemove", "--window", WaitWindow("Browse For Folder", True), "100", "70", "click", "1")
@@ -199,10 +200,11 @@ Public Class ViewerTests
                                         Answer("myzip", "Return")
                                     End Sub)
             steps.Start()
-            ShowRarViewer(rar).cmdExtract.PerformClick()
+            viewer.cmdExtract.PerformClick()
             steps.Join()
         Finally
             Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Nothing)
+            viewer.Close()
         End Try
         Assert.True(File.Exists(rar))
         Assert.True(NoProgressWindow())
