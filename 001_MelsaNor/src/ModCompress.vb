@@ -51,22 +51,17 @@ Module ModCompress
                 ' maps to the same archive, which is why this check asks before overwriting.
                 If FileExists(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip") Then
 
-                    Dim oRetVal As Boolean = False
-
                     ' The second button (No) is the default, so pressing Enter leaves the existing
-                    ' archive alone. Only Yes (6) goes on to pack and wipe.
+                    ' archive alone. Only Yes goes on to pack and wipe.
                     Dim ioresult As Integer = MsgBox("File Exists. Do you want to overwrite it?", vbYesNo + vbDefaultButton2 + vbQuestion, "Confirm Overwrite")
-                    oRetVal = True
 
                     ' Any answer other than Yes skips both packing and wiping, and nothing is
                     ' added to the report.
-                    If ioresult = 6 Then
+                    If ioresult = vbYes Then
 
                         oZip.Create(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip", True)
 
-                        Dim com As String = strPassword
-
-                        oZip.AddFile(fi.FullName, fi.Name, com)
+                        oZip.AddFile(fi.FullName, fi.Name, strPassword)
 
                         ' The original is wiped only if the archive is on disk afterwards. If
                         ' Create or AddFile throws, the Catch block runs first, so nothing is
@@ -84,9 +79,7 @@ Module ModCompress
 
                     oZip.Create(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip", True)
 
-                    Dim com As String = strPassword
-
-                    oZip.AddFile(fi.FullName, fi.Name, com)
+                    oZip.AddFile(fi.FullName, fi.Name, strPassword)
 
                     If FileExists(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip") Then
                         If FileExists(fi.FullName) Then
@@ -103,19 +96,14 @@ Module ModCompress
                 ' C:\Docs\Photos.zip and a folder named a.b becomes a.b.zip.
                 If FileExists(fi.DirectoryName & "\" & fi.Name & ".zip") Then
 
-                    Dim oRetVal As Boolean = False
-
                     Dim ioresult As Integer = MsgBox("File Exists. Do you want to overwrite it?", vbYesNo + vbDefaultButton2 + vbQuestion, "Confirm Overwrite")
-                    oRetVal = True
 
-                    If ioresult = 6 Then
+                    If ioresult = vbYes Then
 
 
                         oZip.Create(fi.DirectoryName & "\" & fi.Name & ".zip", True)
 
-                        Dim com As String = strPassword
-
-                        oZip.AddDirectory(fi.FullName, com)
+                        oZip.AddDirectory(fi.FullName, strPassword)
 
                         If FileExists(fi.DirectoryName & "\" & fi.Name & ".zip") Then
                             If FileExists(fi.FullName) Then
@@ -130,9 +118,7 @@ Module ModCompress
 
                     oZip.Create(fi.DirectoryName & "\" & fi.Name & ".zip", True)
 
-                    Dim com As String = strPassword
-
-                    oZip.AddDirectory(fi.FullName, com)
+                    oZip.AddDirectory(fi.FullName, strPassword)
 
                     If FileExists(fi.DirectoryName & "\" & fi.Name & ".zip") Then
                         If FileExists(fi.FullName) Then
@@ -190,18 +176,13 @@ Module ModCompress
             If FileExists(fi.FullName) Then
                 If FileExists(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip") Then
 
-                    Dim oRetVal As Boolean = False
-
                     Dim ioresult As Integer = MsgBox("File Exists. Do you want to overwrite it?", vbYesNo + vbDefaultButton2 + vbQuestion, "Confirm Overwrite")
-                    oRetVal = True
 
-                    If ioresult = 6 Then
+                    If ioresult = vbYes Then
 
                         oZip.Create(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip", True)
 
-                        Dim com As String = ""
-
-                        oZip.AddFile(fi.FullName, fi.Name, com)
+                        oZip.AddFile(fi.FullName, fi.Name, "")
 
                         If FileExists(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip") Then
                             If FileExists(fi.FullName) Then
@@ -216,9 +197,7 @@ Module ModCompress
 
                     oZip.Create(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip", True)
 
-                    Dim com As String = ""
-
-                    oZip.AddFile(fi.FullName, fi.Name, com)
+                    oZip.AddFile(fi.FullName, fi.Name, "")
 
                     If FileExists(fi.DirectoryName & "\" & System.IO.Path.GetFileNameWithoutExtension(fi.FullName) & ".zip") Then
                         If FileExists(fi.FullName) Then
@@ -233,19 +212,14 @@ Module ModCompress
 
                 If FileExists(fi.DirectoryName & "\" & fi.Name & ".zip") Then
 
-                    Dim oRetVal As Boolean = False
-
                     Dim ioresult As Integer = MsgBox("File Exists. Do you want to overwrite it?", vbYesNo + vbDefaultButton2 + vbQuestion, "Confirm Overwrite")
-                    oRetVal = True
 
-                    If ioresult = 6 Then
+                    If ioresult = vbYes Then
 
 
                         oZip.Create(fi.DirectoryName & "\" & fi.Name & ".zip", True)
 
-                        Dim com As String = ""
-
-                        oZip.AddDirectory(fi.FullName, com)
+                        oZip.AddDirectory(fi.FullName, "")
 
                         If FileExists(fi.DirectoryName & "\" & fi.Name & ".zip") Then
                             If FileExists(fi.FullName) Then
@@ -260,9 +234,7 @@ Module ModCompress
 
                     oZip.Create(fi.DirectoryName & "\" & fi.Name & ".zip", True)
 
-                    Dim com As String = ""
-
-                    oZip.AddDirectory(fi.FullName, com)
+                    oZip.AddDirectory(fi.FullName, "")
 
                     If FileExists(fi.DirectoryName & "\" & fi.Name & ".zip") Then
                         If FileExists(fi.FullName) Then

@@ -117,8 +117,6 @@ Module ModGeneral
             ' The splash form stays up for a fixed two seconds whatever the loading time.
             Thread.Sleep(2000)
             frmProgress.Close()
-            Dim str_path As String
-            str_path = Application.StartupPath & "\myzip.exe"
             'check if it is full version
             If IsFullVersion() = True Then
                 'check if selected item
@@ -169,8 +167,8 @@ Module ModGeneral
     ''' </summary>
     Function LoadResString(ByVal ID_In As Integer) As String
         Try
-            Dim presentation_rm As New System.Resources.ResourceManager("MelsaNor.MelsaNorResource", System.Reflection.Assembly.GetExecutingAssembly)
-            LoadResString = presentation_rm.GetString(ID_In)
+            Dim resourceManager As New System.Resources.ResourceManager("MelsaNor.MelsaNorResource", System.Reflection.Assembly.GetExecutingAssembly)
+            LoadResString = resourceManager.GetString(ID_In)
         Catch ex As Exception
             MsgBox(ex.Message)
             Exit Function
@@ -295,7 +293,7 @@ Module ModGeneral
     Public Sub Check_Process(ByVal filename As String)
         Dim RunningProcesses As Process()
         Dim processCounter As Integer
-        RunningProcesses = Process.GetProcesses(Environment.MachineName.ToString)
+        RunningProcesses = Process.GetProcesses(Environment.MachineName)
         For processCounter = 0 To UBound(RunningProcesses)
             If Trim(filename) = Trim(RunningProcesses(processCounter).ProcessName.ToUpper) Then
                 RunningProcesses(processCounter).Kill()
@@ -383,7 +381,7 @@ Module ModGeneral
         Dim RunningProcesses As Process()
         Dim processCounter As Integer
         System.Windows.Forms.Application.DoEvents()
-        RunningProcesses = Process.GetProcesses(Environment.MachineName.ToString)
+        RunningProcesses = Process.GetProcesses(Environment.MachineName)
         System.Windows.Forms.Application.DoEvents()
         For processCounter = 0 To UBound(RunningProcesses)
             If Trim(EXEName) = Trim(RunningProcesses(processCounter).ProcessName) Then
@@ -395,12 +393,9 @@ Module ModGeneral
     'Determine flow of how to process files
     Public Function checkStatus() As String
 
-        ' get first split of arguments
-        Dim szCommandLineArgument As String
-        szCommandLineArgument = szCommandLine
         ' Items arrive separated by tabs. A single item gives UBound 0, so the loop below still
         ' reads it.
-        Dim tabs_path() As String = szCommandLineArgument.Split(New [Char]() {Chr(9)})
+        Dim tabs_path() As String = szCommandLine.Split(New [Char]() {Chr(9)})
         Dim upperBound As Long
         Dim index_arrZipPath, index_arrCabPath, index_arrRarPath, index_arrPath As Integer
         Dim strTemp As String
@@ -420,32 +415,32 @@ Module ModGeneral
         ReDim arrRarPath(index_arrRarPath)
         ReDim arrPath(index_arrPath)
         Dim L As Long
-        Dim strForInstance As String
+        Dim strItem As String
         For L = 0 To upperBound
-            strForInstance = Trim(tabs_path(L))
+            strItem = Trim(tabs_path(L))
             ' read each file/folder path
-            If Trim(strForInstance) <> "" Then
+            If Trim(strItem) <> "" Then
                 ' Paths that exist as neither a file nor a folder are dropped. If all are dropped,
                 ' no branch below matches and nothing is processed.
-                If FileExists(strForInstance) = True Or FolderExists(strForInstance) = True Then
+                If FileExists(strItem) = True Or FolderExists(strItem) = True Then
                     ' The extension match is exact and case-sensitive, so "a.ZIP" goes to the list
                     ' of items to compress.
-                    If Path.GetExtension(strForInstance) = ".zip" Then 'treat as zip for zip
+                    If Path.GetExtension(strItem) = ".zip" Then 'treat as zip for zip
                         index_arrZipPath += 1
                         ReDim Preserve arrZipPath(index_arrZipPath)
-                        arrZipPath(index_arrZipPath) = strForInstance
-                    ElseIf Path.GetExtension(strForInstance) = ".cab" Then
+                        arrZipPath(index_arrZipPath) = strItem
+                    ElseIf Path.GetExtension(strItem) = ".cab" Then
                         index_arrCabPath += 1
                         ReDim Preserve arrCabPath(index_arrCabPath)
-                        arrCabPath(index_arrCabPath) = strForInstance
-                    ElseIf Path.GetExtension(strForInstance) = ".rar" Then
+                        arrCabPath(index_arrCabPath) = strItem
+                    ElseIf Path.GetExtension(strItem) = ".rar" Then
                         index_arrRarPath += 1
                         ReDim Preserve arrRarPath(index_arrRarPath)
-                        arrRarPath(index_arrRarPath) = strForInstance
+                        arrRarPath(index_arrRarPath) = strItem
                     Else
                         index_arrPath += 1
                         ReDim Preserve arrPath(index_arrPath)
-                        arrPath(index_arrPath) = strForInstance
+                        arrPath(index_arrPath) = strItem
                     End If
                 End If
             End If
@@ -456,8 +451,8 @@ Module ModGeneral
             ' The progress window runs on its own thread while extraction runs on this one. This
             ' branch sets boolExtractProgress to True after the last archive, and that thread sets
             ' it back to False once its window has closed.
-            Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
-            demo.Start()
+            Dim progressThread As New Threading.Thread(AddressOf ShowNoticeExtract)
+            progressThread.Start()
             System.Windows.Forms.Application.DoEvents()
             '"Zip file(s)" to extract zip
             For T As Integer = 1 To arrZipPath.GetUpperBound(0)
@@ -466,8 +461,8 @@ Module ModGeneral
             boolExtractProgress = True
         ElseIf index_arrZipPath = 0 And index_arrCabPath > 0 And index_arrRarPath = 0 And index_arrPath = 0 Then
             'Cab file(s) to extract cab
-            Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
-            demo.Start()
+            Dim progressThread As New Threading.Thread(AddressOf ShowNoticeExtract)
+            progressThread.Start()
             System.Windows.Forms.Application.DoEvents()
             For T As Integer = 1 To arrCabPath.GetUpperBound(0)
                 ModCabExtract.ExtractCab(arrCabPath(T))
@@ -475,8 +470,8 @@ Module ModGeneral
             boolExtractProgress = True
         ElseIf index_arrZipPath = 0 And index_arrCabPath = 0 And index_arrRarPath > 0 And index_arrPath = 0 Then
             'Rar file(s) to extract rar
-            Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
-            demo.Start()
+            Dim progressThread As New Threading.Thread(AddressOf ShowNoticeExtract)
+            progressThread.Start()
             System.Windows.Forms.Application.DoEvents()
             For T As Integer = 1 To arrRarPath.GetUpperBound(0)
                 ModRarExtract.ExtractRar(arrRarPath(T))
@@ -491,8 +486,8 @@ Module ModGeneral
             System.Windows.Forms.Application.DoEvents()
         ElseIf index_arrZipPath >= 0 And index_arrCabPath > 0 And index_arrRarPath > 0 And index_arrPath = 0 Then
             'Zip and Cab and Rar file(s)
-            Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
-            demo.Start()
+            Dim progressThread As New Threading.Thread(AddressOf ShowNoticeExtract)
+            progressThread.Start()
             System.Windows.Forms.Application.DoEvents()
             For T As Integer = 1 To arrZipPath.GetUpperBound(0)
                 ModZipExtract.ExtractZip(arrZipPath(T))
@@ -506,8 +501,8 @@ Module ModGeneral
             boolExtractProgress = True
         ElseIf index_arrZipPath > 0 And index_arrCabPath > 0 And index_arrRarPath = 0 And index_arrPath = 0 Then
             'Zip and Cab file(s)
-            Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
-            demo.Start()
+            Dim progressThread As New Threading.Thread(AddressOf ShowNoticeExtract)
+            progressThread.Start()
             System.Windows.Forms.Application.DoEvents()
             For T As Integer = 1 To arrZipPath.GetUpperBound(0)
                 ModZipExtract.ExtractZip(arrZipPath(T))
@@ -518,8 +513,8 @@ Module ModGeneral
             boolExtractProgress = True
         ElseIf index_arrZipPath > 0 And index_arrCabPath = 0 And index_arrRarPath > 0 And index_arrPath = 0 Then
             'Zip and Rar file(s)
-            Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
-            demo.Start()
+            Dim progressThread As New Threading.Thread(AddressOf ShowNoticeExtract)
+            progressThread.Start()
             System.Windows.Forms.Application.DoEvents()
             For T As Integer = 1 To arrZipPath.GetUpperBound(0)
                 ModZipExtract.ExtractZip(arrZipPath(T))
@@ -530,8 +525,8 @@ Module ModGeneral
             boolExtractProgress = True
         ElseIf index_arrZipPath = 0 And index_arrCabPath > 0 And index_arrRarPath > 0 And index_arrPath = 0 Then
             'Cab and Rar file(s)
-            Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
-            demo.Start()
+            Dim progressThread As New Threading.Thread(AddressOf ShowNoticeExtract)
+            progressThread.Start()
             System.Windows.Forms.Application.DoEvents()
             For T2 As Integer = 1 To arrCabPath.GetUpperBound(0)
                 ModCabExtract.ExtractCab(arrCabPath(T2))

@@ -85,7 +85,7 @@ Public Class clsEncDecString
             ByVal vstrDecryptionKey As String) As String
 
         Dim bytDataToBeDecrypted() As Byte
-        Dim bytTemp() As Byte
+        Dim bytKey() As Byte
         Dim bytIV() As Byte = {121, 241, 10, 1, 132, 74, 11, 39, 255, 91, 45, 78, 14, _
                                 211, 22, 62}
 
@@ -93,7 +93,7 @@ Public Class clsEncDecString
         Dim objRijndaelManaged As RijndaelManaged
         Dim strReturnString As String = String.Empty
         Dim intStart, intLength As Integer
-        Dim i, p As Integer
+        Dim i, intRemaining As Integer
 
         'intialise the encyrption object
         objRijndaelManaged = New RijndaelManaged
@@ -113,12 +113,12 @@ Public Class clsEncDecString
             vstrDecryptionKey = Left(vstrDecryptionKey, 32)
         Else
             intStart = Len(vstrDecryptionKey)
-            p = 32 - intStart
-            vstrDecryptionKey &= StrDup(p, "X")
+            intRemaining = 32 - intStart
+            vstrDecryptionKey &= StrDup(intRemaining, "X")
         End If
 
         'Convert the secret key to a byte array
-        bytTemp = Encoding.ASCII.GetBytes(vstrDecryptionKey.ToCharArray)
+        bytKey = Encoding.ASCII.GetBytes(vstrDecryptionKey.ToCharArray)
 
         ReDim bytBuffer(bytDataToBeDecrypted.Length)
 
@@ -127,7 +127,7 @@ Public Class clsEncDecString
         Dim objCryptoStream As CryptoStream
         Try
             objCryptoStream = New CryptoStream(objMemoryStream, _
-                objRijndaelManaged.CreateDecryptor(bytTemp, bytIV), _
+                objRijndaelManaged.CreateDecryptor(bytKey, bytIV), _
                 CryptoStreamMode.Read)
 
 

@@ -6,8 +6,8 @@ Public Class frmCompressOption
         Try
             If rbCompress.Checked Then
                 ModGeneral.frmCompressOption1.Hide()
-                Dim Thread1 As New System.Threading.Thread(AddressOf ModGeneral.ShowNotice)
-                Thread1.Start()
+                Dim progressThread As New System.Threading.Thread(AddressOf ModGeneral.ShowNotice)
+                progressThread.Start()
                 Application.DoEvents()
                 'Call clear report if listview contain some files
                 If ModGeneral.frm_report.ListView1.Items.Count > 0 Then
@@ -39,8 +39,8 @@ Public Class frmCompressOption
                 Else
                     ModGeneral.frmCompressOption1.Hide()
                     ModGeneral.strPassword = txtPassword.Text
-                    Dim Thread2 As New System.Threading.Thread(AddressOf ModGeneral.ShowNotice)
-                    Thread2.Start()
+                    Dim progressThread As New System.Threading.Thread(AddressOf ModGeneral.ShowNotice)
+                    progressThread.Start()
                     Application.DoEvents()
                     'Call clear report if listview contain some files
                     If ModGeneral.frm_report.ListView1.Items.Count > 0 Then

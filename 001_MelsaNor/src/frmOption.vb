@@ -9,8 +9,8 @@ Public Class frmOption
             If rbExtract.Checked Then
                 ' As checkStatus's archive branches do; the lists of the kinds CombineZCRB does
                 ' not name are empty.
-                Dim demo As New Threading.Thread(AddressOf ShowNoticeExtract)
-                demo.Start()
+                Dim progressThread As New Threading.Thread(AddressOf ShowNoticeExtract)
+                progressThread.Start()
                 Application.DoEvents()
                 For T As Integer = 1 To arrZipPath.GetUpperBound(0)
                     ModZipExtract.ExtractZip(arrZipPath(T))

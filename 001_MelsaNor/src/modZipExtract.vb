@@ -11,15 +11,15 @@ Module ModZipExtract
             oZip.Load(oFile.FullName)
             Dim oFiles() As ZipFile = oZip.Files()
             Dim nFileCount As Integer = oFiles.Length
-            Dim [oF] As ZipFile
+            Dim zf As ZipFile
             Dim strPassword As String = ""
             Dim bFirstTry As Boolean = True
             Dim n As Integer = 0
             Dim p(n) As String
             For i As Integer = 0 To nFileCount - 1
-                [oF] = oFiles(i)
+                zf = oFiles(i)
 
-                If [oF].Encrypted Then
+                If zf.Encrypted Then
                     If n = 0 Then
                         strPassword = InputBoxPassword(oFile.Name)
                         If strPassword <> "" Then
