@@ -12,7 +12,7 @@ Public Class frmExtract
         ''' <summary>
         ''' True during the listing pass in Load and False during the extraction passes.
         ''' </summary>
-        Private showExtract As Boolean
+        Private isListing As Boolean
         Private showUni As Boolean
         ''' <summary>
         ''' Path of the temporary copy in the archive's own folder. It is deleted on exit and after
@@ -24,7 +24,7 @@ Public Class frmExtract
         ''' Holds the original archive path only when a temporary copy was made. Otherwise it stays
         ''' Nothing.
         ''' </summary>
-        Private strCabFile2 As String
+        Private strOriginalCabFile As String
 
 	Public Sub New()
 		MyBase.New()
@@ -45,17 +45,17 @@ Public Class frmExtract
         Try
             If IsUnicode(strCabFile) Then
                 strUnicodeFileName = Path.GetFileNameWithoutExtension(strCabFile)
-                strCabFile2 = strCabFile
+                strOriginalCabFile = strCabFile
                 tempUnicodePath = Path.GetDirectoryName(strCabFile) & "\__MelsaNor__.cab"
                 ' File.Copy without overwrite throws if a file with the temporary name already
                 ' sits in that folder. The Catch then shows the message, and nothing is listed.
                 File.Copy(strCabFile, tempUnicodePath)
-                ' From here on, strCabFile points at the copy and strCabFile2 keeps the original
+                ' From here on, strCabFile points at the copy and strOriginalCabFile keeps the original
                 ' path. Every handler relies on this pair.
                 strCabFile = tempUnicodePath
             End If
 
-            showExtract = True
+            isListing = True
             cabFile = New Extract
             ' The handler is attached before ExtractFile so that it sees every file of this
             ' listing pass.
@@ -87,7 +87,7 @@ Public Class frmExtract
     ''' it declines each file that is not selected in lv.
     ''' </summary>
     Private Sub evBeforeCopyFile(ByVal k_Info As Extract.kCabinetFileInfo)
-        If showExtract Then
+        If isListing Then
             lv.Items.Add(getDetail(k_Info))
         Else
             k_Info.b_Skip = Not lv.SelectedItems.Cast(Of ListViewItem).Any(Function(item) item.Text = getDetail(k_Info))
@@ -95,24 +95,22 @@ Public Class frmExtract
     End Sub
 
     Private Sub cmdExtractSame_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExtractSame.Click
-        Dim szCurrentIteminList As String
+        Dim szArchiveName As String
         Dim tmpExtract As Extract
 
         Try
             tmpExtract = New Extract
-            szCurrentIteminList = Path.GetFileNameWithoutExtension(strCabFile)
+            szArchiveName = Path.GetFileNameWithoutExtension(strCabFile)
             ' extract all objects
             If chkAll.Checked = True Then
                 ' The temporary name marks an archive that Load copied because its name was
-                ' non-ASCII, so the real file name comes from strCabFile2 and not from strCabFile.
+                ' non-ASCII, so the real file name comes from strOriginalCabFile and not from strCabFile.
                 If Path.GetFileNameWithoutExtension(strCabFile) = "__MelsaNor__" Then
                     Dim tmpInfo As FileInfo
                     ' Cleared before the real extraction so it no longer holds the True set for
                     ' the listing pass in Load.
-                    showExtract = False
-                    tmpInfo = New FileInfo(strCabFile2)
-                    Dim tmpLen As Short
-                    tmpLen = Len(tmpInfo.Name)
+                    isListing = False
+                    tmpInfo = New FileInfo(strOriginalCabFile)
 
                     Dim tmpPos As Short
                     ' A name with no dot ends the handler without extracting anything or closing
@@ -154,7 +152,7 @@ Public Class frmExtract
                         ' A partial selection keeps it and shows message 561.
                         If lv.Items.Count = lv.SelectedItems.Count Then
                             Dim destFile As FileInfo
-                            destFile = New FileInfo(strCabFile2)
+                            destFile = New FileInfo(strOriginalCabFile)
                             destFile.Delete()
                         Else
                             MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
@@ -166,10 +164,8 @@ Public Class frmExtract
                     Me.Close()
                 Else
                     Dim tmpInfo As FileInfo
-                    showExtract = False
+                    isListing = False
                     tmpInfo = New FileInfo(strCabFile)
-                    Dim tmpLen As Short
-                    tmpLen = Len(tmpInfo.Name)
 
                     Dim tmpPos As Short
                     tmpPos = InStrRev(tmpInfo.Name, ".")
@@ -190,7 +186,7 @@ Public Class frmExtract
                     Else
                         progressThread.Start()
                         Application.DoEvents()
-                        cabFile.ExtractFile((strCabFile), (getSourcePath(strCabFile) & szCurrentIteminList & "\"))
+                        cabFile.ExtractFile((strCabFile), (getSourcePath(strCabFile) & szArchiveName & "\"))
                     End If
 
                     If (chkDelete.Checked = True) Then
@@ -214,10 +210,8 @@ Public Class frmExtract
 
             If Path.GetFileNameWithoutExtension(strCabFile) = "__MelsaNor__" Then
                 Dim tmpInfo As FileInfo
-                showExtract = False
-                tmpInfo = New FileInfo(strCabFile2)
-                Dim tmpLen As Short
-                tmpLen = Len(tmpInfo.Name)
+                isListing = False
+                tmpInfo = New FileInfo(strOriginalCabFile)
 
                 Dim tmpPos As Short
                 tmpPos = InStrRev(tmpInfo.Name, ".")
@@ -245,7 +239,7 @@ Public Class frmExtract
                 If (chkDelete.Checked = True) Then
                     If lv.Items.Count = lv.SelectedItems.Count Then
                         Dim destFile As FileInfo
-                        destFile = New FileInfo(strCabFile2)
+                        destFile = New FileInfo(strOriginalCabFile)
                         destFile.Delete()
                     Else
                         MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
@@ -255,10 +249,8 @@ Public Class frmExtract
                 Me.Close()
             Else
                 Dim tmpInfo As FileInfo
-                showExtract = False
+                isListing = False
                 tmpInfo = New FileInfo(strCabFile)
-                Dim tmpLen As Short
-                tmpLen = Len(tmpInfo.Name)
 
                 Dim tmpPos As Short
                 tmpPos = InStrRev(tmpInfo.Name, ".")
@@ -278,7 +270,7 @@ Public Class frmExtract
                 Else
                     progressThread.Start()
                     Application.DoEvents()
-                    cabFile.ExtractFile((strCabFile), (getSourcePath(strCabFile) & szCurrentIteminList & "\"))
+                    cabFile.ExtractFile((strCabFile), (getSourcePath(strCabFile) & szArchiveName & "\"))
                 End If
                 If (chkDelete.Checked = True) Then
                     If lv.Items.Count = lv.SelectedItems.Count Then
@@ -304,21 +296,19 @@ Public Class frmExtract
     End Sub
 
     Private Sub cmdExtract_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExtract.Click
-        Dim szCurrentIteminList As String
+        Dim szArchiveName As String
         Dim tmpExtract As Extract
 
         Try
             tmpExtract = New Extract
-            szCurrentIteminList = Path.GetFileNameWithoutExtension(strCabFile)
+            szArchiveName = Path.GetFileNameWithoutExtension(strCabFile)
             ' extract all objects
             If chkAll.Checked = True Then
 
                 If Path.GetFileNameWithoutExtension(strCabFile) = "__MelsaNor__" Then
                     Dim tmpInfo As FileInfo
-                    showExtract = False
-                    tmpInfo = New FileInfo(strCabFile2)
-                    Dim tmpLen As Short
-                    tmpLen = Len(tmpInfo.Name)
+                    isListing = False
+                    tmpInfo = New FileInfo(strOriginalCabFile)
 
                     Dim tmpPos As Short
                     tmpPos = InStrRev(tmpInfo.Name, ".")
@@ -331,25 +321,25 @@ Public Class frmExtract
                     tmpPos = InStrRev(MyName, ".")
                     Dim progressThread As Threading.Thread
                     progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
-                    Dim tmpMe As String
+                    Dim strTargetFolder As String
                     Dim tmpSavePath As String
                     If tmpPos > 1 Then
                         ' A cancelled folder dialog gives "", and the handler leaves before
                         ' anything is started, extracted or deleted.
-                        tmpMe = GetPath()
-                        If tmpMe = "" Then Exit Sub
+                        strTargetFolder = GetPath()
+                        If strTargetFolder = "" Then Exit Sub
                         progressThread.Start()
                         Application.DoEvents()
-                        cabFile.ExtractFile((strCabFile), (tmpMe))
+                        cabFile.ExtractFile((strCabFile), (strTargetFolder))
                     Else
-                        tmpMe = GetPath()
-                        If tmpMe = "" Then Exit Sub
+                        strTargetFolder = GetPath()
+                        If strTargetFolder = "" Then Exit Sub
                         ' A drive root from FolderBrowserDialog already ends in "\" ("C:\"), while
                         ' other folders do not, so the separator is added only when it is missing.
-                        If Strings.Right(tmpMe, 1) <> "\" Then
-                            tmpMe = tmpMe & "\"
+                        If Strings.Right(strTargetFolder, 1) <> "\" Then
+                            strTargetFolder = strTargetFolder & "\"
                         End If
-                        tmpSavePath = tmpMe & strUnicodeFileName
+                        tmpSavePath = strTargetFolder & strUnicodeFileName
                         progressThread.Start()
                         Application.DoEvents()
                         ' This branch extracts through tmpExtract, which has no evBeforeCopyFile
@@ -362,7 +352,7 @@ Public Class frmExtract
                     If (chkDelete.Checked = True) Then
                         If lv.Items.Count = lv.SelectedItems.Count Then
                             Dim destFile As FileInfo
-                            destFile = New FileInfo(strCabFile2)
+                            destFile = New FileInfo(strOriginalCabFile)
                             destFile.Delete()
                         Else
                             MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
@@ -371,11 +361,9 @@ Public Class frmExtract
                     boolExtractProgress = True
                     Me.Close()
                 Else
-                    showExtract = False
+                    isListing = False
                     Dim tmpInfo As FileInfo
                     tmpInfo = New FileInfo(strCabFile)
-                    Dim tmpLen As Short
-                    tmpLen = Len(tmpInfo.Name)
 
                     Dim tmpPos As Short
                     tmpPos = InStrRev(tmpInfo.Name, ".")
@@ -388,21 +376,21 @@ Public Class frmExtract
                     tmpPos = InStrRev(MyName, ".")
                     Dim progressThread As Threading.Thread
                     progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
-                    Dim tmpMe As String
+                    Dim strTargetFolder As String
                     Dim tmpSavePath As String
                     If tmpPos > 1 Then
-                        tmpMe = GetPath()
-                        If tmpMe = "" Then Exit Sub
+                        strTargetFolder = GetPath()
+                        If strTargetFolder = "" Then Exit Sub
                         progressThread.Start()
                         Application.DoEvents()
-                        cabFile.ExtractFile((strCabFile), (tmpMe))
+                        cabFile.ExtractFile((strCabFile), (strTargetFolder))
                     Else
-                        tmpMe = GetPath()
-                        If tmpMe = "" Then Exit Sub
-                        If Strings.Right(tmpMe, 1) <> "\" Then
-                            tmpMe = tmpMe & "\"
+                        strTargetFolder = GetPath()
+                        If strTargetFolder = "" Then Exit Sub
+                        If Strings.Right(strTargetFolder, 1) <> "\" Then
+                            strTargetFolder = strTargetFolder & "\"
                         End If
-                        tmpSavePath = tmpMe & szCurrentIteminList & "\"
+                        tmpSavePath = strTargetFolder & szArchiveName & "\"
                         progressThread.Start()
                         Application.DoEvents()
                         cabFile.ExtractFile((strCabFile), (tmpSavePath))
@@ -430,10 +418,8 @@ Public Class frmExtract
 
             If Path.GetFileNameWithoutExtension(strCabFile) = "__MelsaNor__" Then
                 Dim tmpInfo As FileInfo
-                showExtract = False
-                tmpInfo = New FileInfo(strCabFile2)
-                Dim tmpLen As Short
-                tmpLen = Len(tmpInfo.Name)
+                isListing = False
+                tmpInfo = New FileInfo(strOriginalCabFile)
 
                 Dim tmpPos As Short
                 tmpPos = InStrRev(tmpInfo.Name, ".")
@@ -446,21 +432,21 @@ Public Class frmExtract
                 tmpPos = InStrRev(MyName, ".")
                 Dim progressThread As Threading.Thread
                 progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
-                Dim tmpMe As String
+                Dim strTargetFolder As String
                 Dim tmpSavePath As String
                 If tmpPos > 1 Then
-                    tmpMe = GetPath()
-                    If tmpMe = "" Then Exit Sub
+                    strTargetFolder = GetPath()
+                    If strTargetFolder = "" Then Exit Sub
                     progressThread.Start()
                     Application.DoEvents()
-                    cabFile.ExtractFile((strCabFile), (tmpMe))
+                    cabFile.ExtractFile((strCabFile), (strTargetFolder))
                 Else
-                    tmpMe = GetPath()
-                    If tmpMe = "" Then Exit Sub
-                    If Strings.Right(tmpMe, 1) <> "\" Then
-                        tmpMe = tmpMe & "\"
+                    strTargetFolder = GetPath()
+                    If strTargetFolder = "" Then Exit Sub
+                    If Strings.Right(strTargetFolder, 1) <> "\" Then
+                        strTargetFolder = strTargetFolder & "\"
                     End If
-                    tmpSavePath = tmpMe & strUnicodeFileName
+                    tmpSavePath = strTargetFolder & strUnicodeFileName
                     progressThread.Start()
                     Application.DoEvents()
                     tmpExtract.ExtractFile((strCabFile), (tmpSavePath))
@@ -471,7 +457,7 @@ Public Class frmExtract
                 If (chkDelete.Checked = True) Then
                     If lv.Items.Count = lv.SelectedItems.Count Then
                         Dim destFile As FileInfo
-                        destFile = New FileInfo(strCabFile2)
+                        destFile = New FileInfo(strOriginalCabFile)
                         destFile.Delete()
                     Else
                         MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
@@ -480,11 +466,9 @@ Public Class frmExtract
                 boolExtractProgress = True
                 Me.Close()
             Else
-                showExtract = False
+                isListing = False
                 Dim tmpInfo As FileInfo
                 tmpInfo = New FileInfo(strCabFile)
-                Dim tmpLen As Short
-                tmpLen = Len(tmpInfo.Name)
 
                 Dim tmpPos As Short
                 tmpPos = InStrRev(tmpInfo.Name, ".")
@@ -497,21 +481,21 @@ Public Class frmExtract
                 tmpPos = InStrRev(MyName, ".")
                 Dim progressThread As Threading.Thread
                 progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
-                Dim tmpMe As String
+                Dim strTargetFolder As String
                 Dim tmpSavePath As String
                 If tmpPos > 1 Then
-                    tmpMe = GetPath()
-                    If tmpMe = "" Then Exit Sub
+                    strTargetFolder = GetPath()
+                    If strTargetFolder = "" Then Exit Sub
                     progressThread.Start()
                     Application.DoEvents()
-                    cabFile.ExtractFile((strCabFile), (tmpMe))
+                    cabFile.ExtractFile((strCabFile), (strTargetFolder))
                 Else
-                    tmpMe = GetPath()
-                    If tmpMe = "" Then Exit Sub
-                    If Strings.Right(tmpMe, 1) <> "\" Then
-                        tmpMe = tmpMe & "\"
+                    strTargetFolder = GetPath()
+                    If strTargetFolder = "" Then Exit Sub
+                    If Strings.Right(strTargetFolder, 1) <> "\" Then
+                        strTargetFolder = strTargetFolder & "\"
                     End If
-                    tmpSavePath = tmpMe & szCurrentIteminList & "\"
+                    tmpSavePath = strTargetFolder & szArchiveName & "\"
                     progressThread.Start()
                     Application.DoEvents()
                     cabFile.ExtractFile((strCabFile), (tmpSavePath))
@@ -596,9 +580,7 @@ Public Class frmExtract
         If FBD.ShowDialog = DialogResult.OK Then
             Loc = FBD.SelectedPath
         Else
-            Dim strTemp As String
-            strTemp = ""
-            Return strTemp
+            Return ""
         End If
         Return Loc
     End Function

@@ -15,9 +15,9 @@ Public Class frmLanguage
 		On Error Resume Next
 		Dim szRes As String
 		Dim cFiles As Integer
-		Dim File() As String = Directory.GetFiles(Application.StartupPath, "lang*.resx")
-		For cFiles = 0 To File.Length - 1
-			szRes = File(cFiles)
+		Dim resFiles() As String = Directory.GetFiles(Application.StartupPath, "lang*.resx")
+		For cFiles = 0 To resFiles.Length - 1
+			szRes = resFiles(cFiles)
 			cblcid.Items.Add(Load999String(szRes))
 		Next
 
@@ -52,7 +52,7 @@ L0:
 
 	End Function
 
-	Private Sub cmdApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
+	Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
 
 
 		If cblcid.SelectedIndex = -1 Then

@@ -18,7 +18,7 @@ Partial Class frmRarExtract
     End Sub
 
     Public strRarFile As String
-    Dim d As Decompressor
+    Dim rarDecompressor As Decompressor
     Private m_SortingColumn As ColumnHeader
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
         Me.Close()
@@ -26,16 +26,16 @@ Partial Class frmRarExtract
 
     Private Sub cmdExtractSame_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdExtractSame.Click
         Dim iItemCount As Short
-        Dim td As Threading.Thread
+        Dim progressThread As Threading.Thread
         Try
 
             If chkAll.Checked Then
-                td = New Threading.Thread(AddressOf ShowNoticeExtract)
-                td.Start()
+                progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
+                progressThread.Start()
                 ' The extraction below runs on the UI thread and blocks it until done, so
                 ' pending messages get one turn here first.
                 Application.DoEvents()
-                d.UnPackAll(getSourcePath(strRarFile))
+                rarDecompressor.UnPackAll(getSourcePath(strRarFile))
 
                 '161783
                 If chkDelete.Checked Then
@@ -58,8 +58,8 @@ Partial Class frmRarExtract
             Select Case Me.lv.SelectedItems.Count
                 Case 0
                     ' Every "%username" in message 524 is replaced, matched
-                    ' case-insensitively. 48 is the exclamation icon style.
-                    MsgBox(Replace(LoadAString(524), "%username", szUserName, 1, -1, CompareMethod.Text), 48, LoadAString(300))
+                    ' case-insensitively.
+                    MsgBox(Replace(LoadAString(524), "%username", szUserName, 1, -1, CompareMethod.Text), MsgBoxStyle.Exclamation, LoadAString(300))
                     Exit Sub
                 Case Else
                     ' VB arrays take an upper bound, so n selections give indexes 0 to n-1.
@@ -72,10 +72,10 @@ Partial Class frmRarExtract
                         sArray(L) = Me.lv.SelectedItems.Item(L).Text
                     Next
 
-                    td = New Threading.Thread(AddressOf ShowNoticeExtract)
-                    td.Start()
+                    progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
+                    progressThread.Start()
                     Application.DoEvents()
-                    d.UnPack(sArray, getSourcePath(strRarFile))
+                    rarDecompressor.UnPack(sArray, getSourcePath(strRarFile))
 
                     '161783
                     If chkDelete.Checked Then
@@ -86,7 +86,7 @@ Partial Class frmRarExtract
                             Dim fi As New FileInfo(strRarFile)
                             fi.Delete()
                         Else
-                            MsgBox(LoadAString(561), 48, LoadAString(300))
+                            MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
                         End If
                     End If
                     mainFrmTarget.refreshApplication()
@@ -102,7 +102,7 @@ Partial Class frmRarExtract
 
     Private Sub cmdExtract_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExtract.Click
         Dim iItemCount As Short
-        Dim td As Threading.Thread
+        Dim progressThread As Threading.Thread
         Try
             If chkAll.Checked Then
 
@@ -111,11 +111,11 @@ Partial Class frmRarExtract
                 ' before any thread is started or anything is unpacked.
                 If szPath = "" Then Exit Sub
 
-                td = New Threading.Thread(AddressOf ShowNoticeExtract)
-                td.Start()
+                progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
+                progressThread.Start()
                 Application.DoEvents()
 
-                d.UnPackAll(szPath)
+                rarDecompressor.UnPackAll(szPath)
 
                 '161783
                 If chkDelete.Checked Then
@@ -134,7 +134,7 @@ Partial Class frmRarExtract
 
             Select Case Me.lv.SelectedItems.Count
                 Case 0
-                    MsgBox(Replace(LoadAString(524), "%username", szUserName, 1, -1, CompareMethod.Text), 48, LoadAString(300))
+                    MsgBox(Replace(LoadAString(524), "%username", szUserName, 1, -1, CompareMethod.Text), MsgBoxStyle.Exclamation, LoadAString(300))
                     Exit Sub
                 Case Else
                     Dim sArray(lv.SelectedItems.Count - 1) As String
@@ -148,11 +148,11 @@ Partial Class frmRarExtract
                     ' leaves before any thread is started or anything is unpacked.
                     If szPath = "" Then Exit Sub
 
-                    td = New Threading.Thread(AddressOf ShowNoticeExtract)
-                    td.Start()
+                    progressThread = New Threading.Thread(AddressOf ShowNoticeExtract)
+                    progressThread.Start()
                     Application.DoEvents()
 
-                    d.UnPack(sArray, szPath)
+                    rarDecompressor.UnPack(sArray, szPath)
 
                     '161783
                     If chkDelete.Checked Then
@@ -163,7 +163,7 @@ Partial Class frmRarExtract
                             Dim fi As New FileInfo(strRarFile)
                             fi.Delete()
                         Else
-                            MsgBox(LoadAString(561), 48, LoadAString(300))
+                            MsgBox(LoadAString(561), MsgBoxStyle.Exclamation, LoadAString(300))
                         End If
                     End If
                     mainFrmTarget.refreshApplication()
@@ -195,21 +195,21 @@ Partial Class frmRarExtract
         Return ""
     End Function
 
-    Private boolExtractRar As Boolean
+    Private boolEntriesListed As Boolean
 
     ''' <summary>
     ''' On the first activation only, opens the archive and lists its entries; a file that is not a
     ''' RAR archive is refused and the form closes.
     ''' </summary>
     Private Sub frmRarExtract_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
-        If boolExtractRar Then Exit Sub
-        boolExtractRar = True
+        If boolEntriesListed Then Exit Sub
+        boolEntriesListed = True
         If DecompressSuccess() = False Then
             MsgBox("Sorry! Fail to open " & strRarFile, MsgBoxStyle.Critical, "Error")
             Me.Close()
             Exit Sub
         End If
-        For Each r As Decompressor.RAREntry In d.RARFiles
+        For Each r As Decompressor.RAREntry In rarDecompressor.RARFiles
             Dim lvi As New ListViewItem(r.FileName)
             lvi.SubItems.Add(CStr(r.Attributes))
             lvi.SubItems.Add(CStr(r.PackSize))
@@ -217,7 +217,7 @@ Partial Class frmRarExtract
             lvi.SubItems.Add(Hex(r.CRC))
             lv.Items.Add(lvi)
         Next
-        AddHandler d.OnUnpacked, AddressOf Unpacked
+        AddHandler rarDecompressor.OnUnpacked, AddressOf Unpacked
     End Sub
 
     Private Sub frmRarExtract_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -293,18 +293,18 @@ Partial Class frmRarExtract
     End Sub
 
     ''' <summary>
-    ''' Returns False if the Decompressor constructor throws, and d then keeps its previous
-    ''' value. The extract handlers call d, so this must succeed first.
+    ''' Returns False if the Decompressor constructor throws, and rarDecompressor then keeps its
+    ''' previous value. The extract handlers call rarDecompressor, so this must succeed first.
     ''' </summary>
     Private Function DecompressSuccess() As Boolean
-        Dim str As Boolean = False
+        Dim opened As Boolean = False
         Try
-            d = New Decompressor(strRarFile)
-            str = True
+            rarDecompressor = New Decompressor(strRarFile)
+            opened = True
         Catch ex As Exception
-            str = False
+            opened = False
         End Try
-        Return str
+        Return opened
     End Function
 
 End Class

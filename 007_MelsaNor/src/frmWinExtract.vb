@@ -119,16 +119,16 @@ Public Class frmWinExtract
 
     Private Sub _OpenFile(ByVal fileName As String)
         Try
-            Dim lResult As Integer
+            Dim dotIndex As Integer
             Dim oZipArchive As ZipArchive = New ZipArchive("YOUR-EACOMPRESSION-LICENSE-KEY")
             oZipArchive.FileNameCharset = "utf-8"
             ' Set the proper compression format, zip by default
-            lResult = fileName.LastIndexOf(".")
+            dotIndex = fileName.LastIndexOf(".")
             ' Any extension other than ".zip" (case-insensitive) loads as Gzip, e.g. "a.ZIP" stays
             ' zip and "a.tar.gz" gives ".gz", which is Gzip. With no dot the default format is
             ' kept. The dot is searched in the whole path, so a dot in a folder name also counts.
-            If lResult <> -1 Then
-                Dim sExtension As String = fileName.Substring(lResult)
+            If dotIndex <> -1 Then
+                Dim sExtension As String = fileName.Substring(dotIndex)
                 If String.Compare(sExtension, ".zip", True) <> 0 Then
                     oZipArchive.Format = CompressionFormat.Gzip
                 End If
@@ -157,7 +157,6 @@ Public Class frmWinExtract
         Dim oZipFiles() As ZipFile = m_oZipArchive.Files
         cnt = oZipFiles.Length
 
-        Dim size As Long = 0
         For i As Integer = 0 To cnt - 1
             Dim zf As ZipFile = oZipFiles(i)
             Dim name As String = zf.Name
@@ -193,8 +192,6 @@ Public Class frmWinExtract
             ' The extract handlers read the ZipFile back from this Tag.
             lvi.Tag = zf
             lv.Items.Add(lvi)
-
-            size += zf.Length
 
             ' Keeps the window responsive while large archives are listed.
             System.Windows.Forms.Application.DoEvents()
