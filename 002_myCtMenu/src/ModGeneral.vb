@@ -4,7 +4,7 @@ Module ModGeneral
     <STAThread()> _
     Sub main()
         Try
-            Dim newKS As New VistaElevate.Class1
+            Dim uacCheck As New VistaElevate.Class1
             Dim strKSregSvrPath As String = System.Windows.Forms.Application.StartupPath & "\myzipReg.exe"
             Dim appPath As DirectoryInfo = New DirectoryInfo(System.Windows.Forms.Application.StartupPath)
             ' Bin is two levels above the startup folder, so C:\A\B\C gives C:\A\Bin. With fewer
@@ -13,10 +13,10 @@ Module ModGeneral
             Dim kspath As String = ""
             kspath = myPath.Parent.FullName + "\Bin"
             Dim strRegRootPath As String = kspath & "\createRegRoot.exe"
-            Dim smaRC As String = kspath & "\MelsaNorRC.dll"
+            Dim MelsaNorDllPath As String = kspath & "\MelsaNorRC.dll"
 
             ' Only 1 launches the tools through runas; other values start them unelevated.
-            If CInt(newKS.GetVistaUAC) = 1 Then
+            If CInt(uacCheck.GetVistaUAC) = 1 Then
                 If File.Exists(strKSregSvrPath) Then
                     StartElevate(strKSregSvrPath)
                 End If
@@ -24,14 +24,14 @@ Module ModGeneral
                     StartElevate(strRegRootPath)
                 End If
 
-                If (File.Exists(smaRC)) Then
+                If (File.Exists(MelsaNorDllPath)) Then
                     ' StartElevate passes no arguments, so regsvr32 runs from an overwritten batch
                     ' file, with quotes keeping spaced paths whole.
-                    Dim myw As New System.IO.StreamWriter(System.Windows.Forms.Application.StartupPath & "\regsvrBat.bat", False)
-                    myw.WriteLine("regsvr32 /s " & Chr(34) & smaRC & Chr(34))
+                    Dim regBat As New System.IO.StreamWriter(System.Windows.Forms.Application.StartupPath & "\regsvrBat.bat", False)
+                    regBat.WriteLine("regsvr32 /s " & Chr(34) & MelsaNorDllPath & Chr(34))
                     ' Close flushes the command before the batch runs.
-                    myw.Close()
-                    myw = Nothing
+                    regBat.Close()
+                    regBat = Nothing
                     StartElevate(System.Windows.Forms.Application.StartupPath & "\regsvrBat.bat")
 
                 End If
@@ -43,11 +43,11 @@ Module ModGeneral
                     FileExecute(strRegRootPath)
                 End If
 
-                If (File.Exists(smaRC)) Then
-                    Dim myw As New System.IO.StreamWriter(System.Windows.Forms.Application.StartupPath & "\regsvrBat.bat", False)
-                    myw.WriteLine("regsvr32 /s " & Chr(34) & smaRC & Chr(34))
-                    myw.Close()
-                    myw = Nothing
+                If (File.Exists(MelsaNorDllPath)) Then
+                    Dim regBat As New System.IO.StreamWriter(System.Windows.Forms.Application.StartupPath & "\regsvrBat.bat", False)
+                    regBat.WriteLine("regsvr32 /s " & Chr(34) & MelsaNorDllPath & Chr(34))
+                    regBat.Close()
+                    regBat = Nothing
                     FileExecute(System.Windows.Forms.Application.StartupPath & "\regsvrBat.bat")
                 End If
             End If
@@ -67,9 +67,9 @@ Module ModGeneral
         run.ErrorDialog = False
 
         Try
-            Dim ps As Process = Process.Start(run)
+            Process.Start(run)
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Function
@@ -78,15 +78,15 @@ Module ModGeneral
     ''' </summary>
     Sub FileExecute(ByVal FileName As String, Optional ByVal para As String = "")
         Try
-            Dim StrProcess As New Process
-            StrProcess.StartInfo.FileName = FileName
-            StrProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
+            Dim oProcess As New Process
+            oProcess.StartInfo.FileName = FileName
+            oProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
 
             If Trim(para) <> "" Then
-                StrProcess.StartInfo.Arguments = para
+                oProcess.StartInfo.Arguments = para
             End If
 
-            StrProcess.Start()
+            oProcess.Start()
 
         Catch ex As Exception
 

@@ -5,7 +5,7 @@ Module ModGeneral
     Public Sub main()
         ' Any exception here ends the program without a message.
         Try
-            Dim test As New VistaElevate.Class1
+            Dim uacCheck As New VistaElevate.Class1
             Dim MyCurLoc As String
             ' Index 0 is the program path, so an upper bound above 0 means a folder argument was
             ' given; only the first is used.
@@ -27,7 +27,7 @@ Module ModGeneral
             End If
             ' A result of 1 launches every step through StartElevate; any other value runs them
             ' without elevation.
-            If test.GetVistaUAC = 1 Then
+            If uacCheck.GetVistaUAC = 1 Then
                 If File.Exists(MelsaNorDllPath) Then
                     Dim regBat As New StreamWriter(Application.StartupPath & "\regsvrUBat.bat", False)
                     ' Chr(34) quotes the path so spaces stay in one argument; /u unregisters and
@@ -50,16 +50,16 @@ Module ModGeneral
                 End If
             Else
                 If File.Exists(MelsaNorDllPath) Then
-                    Dim writefile As New StreamWriter(Application.StartupPath & "\regsvrUBat.bat", False)
-                    writefile.WriteLine("regsvr32 /s /u " & Chr(34) & MelsaNorDllPath & Chr(34))
-                    writefile.Close()
-                    writefile = Nothing
+                    Dim regBat As New StreamWriter(Application.StartupPath & "\regsvrUBat.bat", False)
+                    regBat.WriteLine("regsvr32 /s /u " & Chr(34) & MelsaNorDllPath & Chr(34))
+                    regBat.Close()
+                    regBat = Nothing
                     FileExecute(Application.StartupPath & "\regsvrUBat.bat")
                 End If
-                Dim writefile2 As New StreamWriter(Application.StartupPath & "\stfileloc.stp", False)
-                writefile2.WriteLine(MyCurLoc)
-                writefile2.Close()
-                writefile2 = Nothing
+                Dim writefile As New StreamWriter(Application.StartupPath & "\stfileloc.stp", False)
+                writefile.WriteLine(MyCurLoc)
+                writefile.Close()
+                writefile = Nothing
                 If File.Exists(stdregPath) Then
                     FileExecute(stdregPath)
                 End If
@@ -82,9 +82,9 @@ Module ModGeneral
         psi.Verb = "runas"
         psi.ErrorDialog = False
         Try
-            Dim p_start As Process = Process.Start(psi)
+            Process.Start(psi)
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Function
     Public Sub FileExecute(ByVal FileName As String, Optional ByVal para As String = "")
@@ -97,7 +97,7 @@ Module ModGeneral
             End If
             oProcess.Start()
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Public Function FileExists(ByVal FileFullPath As String) As Boolean

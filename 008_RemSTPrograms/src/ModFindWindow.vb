@@ -4,13 +4,11 @@ Module ModFindWindow
     Private Const WM_CLOSE As Integer = &H10
     Public Function CloseMelsanor()
         Dim hWin As Integer
-        Dim Class_Name As String
+        Dim Window_Name As String
         Try
-            Dim Hwnd As New IntPtr(0)
-
-            Class_Name = "MelsaNor Launchpad"
+            Window_Name = "MelsaNor Launchpad"
             ' Searches by window caption only, because the class argument is Nothing.
-            hWin = FindWindow(Nothing, Class_Name)
+            hWin = FindWindow(Nothing, Window_Name)
             If hWin > 0 Then
                 ' WM_CLOSE asks the launcher to close itself, and SendMessage waits until that
                 ' window has handled it.
@@ -24,13 +22,13 @@ Module ModFindWindow
     End Function
     Public Function WaitMelsanorSetting()
         Dim hWin As Integer
-        Dim Class_Name As String
+        Dim Window_Name As String
         Dim ii As Integer
 
         Try
 
-            Class_Name = "MelsaNor Settings"
-            hWin = FindWindow(Nothing, Class_Name)
+            Window_Name = "MelsaNor Settings"
+            hWin = FindWindow(Nothing, Window_Name)
             If hWin > 0 Then
                 ii = 1
                 ' Checks once a second, at most 12 times (about 12 seconds), and stops as soon as
@@ -38,7 +36,7 @@ Module ModFindWindow
                 Do
                     Application.DoEvents()
                     System.Threading.Thread.Sleep(1000)
-                    hWin = FindWindow(Nothing, Class_Name)
+                    hWin = FindWindow(Nothing, Window_Name)
                     If hWin > 0 Then
                     Else
                         Exit Do

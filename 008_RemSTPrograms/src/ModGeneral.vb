@@ -2,36 +2,36 @@ Imports Microsoft.Win32
 
 Module ModGeneral
     Public Sub main()
-        Dim sw As IO.StreamReader
+        Dim sr As IO.StreamReader
         Dim objReg As RegistryKey
-        Dim keyname As String
-        Dim s As String
-        Dim sww As IO.StreamWriter
+        Dim valueName As String
+        Dim installFolder As String
+        Dim sw As IO.StreamWriter
         Try
             ' Without the path file nothing is removed, and the startup entry below also stays.
             If FileExists(Application.StartupPath & "\stfileloc.stp") = False Then Exit Sub
 
-            sw = New IO.StreamReader(Application.StartupPath & "\stfileloc.stp")
-            s = sw.ReadLine
+            sr = New IO.StreamReader(Application.StartupPath & "\stfileloc.stp")
+            installFolder = sr.ReadLine
             ' The reader is closed before the delete below, so its open handle cannot block it.
-            sw.Close()
-            sw = Nothing
+            sr.Close()
+            sr = Nothing
 
             IO.File.Delete(Application.StartupPath & "\stfileloc.stp")
             ' If the delete did not take, "done" overwrites the stored folder path.
             If FileExists(Application.StartupPath & "\stfileloc.stp") Then
-                sww = New IO.StreamWriter(Application.StartupPath & "\stfileloc.stp", False)
-                sww.WriteLine("done")
-                sww.Close()
-                sww = Nothing
+                sw = New IO.StreamWriter(Application.StartupPath & "\stfileloc.stp", False)
+                sw.WriteLine("done")
+                sw.Close()
+                sw = Nothing
             End If
 
-            If Trim(s) <> "" Then
-                If FolderExists(s) Then
+            If Trim(installFolder) <> "" Then
+                If FolderExists(installFolder) Then
                     ' Only a folder whose path contains "MelsaNor Programs" is deleted, along
                     ' with all its contents.
-                    If InStr(s, "MelsaNor Programs") > 0 Then
-                        Dim di As New IO.DirectoryInfo(s)
+                    If InStr(installFolder, "MelsaNor Programs") > 0 Then
+                        Dim di As New IO.DirectoryInfo(installFolder)
                         di.Delete(True)
                     End If
                 End If
@@ -39,8 +39,8 @@ Module ModGeneral
 
             ' Deleting this Run value stops the helper from starting again at the next sign-in.
             objReg = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
-            For Each keyname In objReg.GetValueNames
-                If Trim(keyname) = "RemSTPrograms" Then
+            For Each valueName In objReg.GetValueNames
+                If Trim(valueName) = "RemSTPrograms" Then
                     objReg.DeleteValue("RemSTPrograms")
                     Exit For
                 End If

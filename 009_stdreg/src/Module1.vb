@@ -8,7 +8,7 @@ Module Module1
         Dim MyDI As DirectoryInfo
 
         Dim sr As StreamReader
-        Dim sLine, dllloc, tmpap As String
+        Dim valueName, dllloc, installFolder As String
         Dim sTmpDir As String
 
         Try
@@ -25,20 +25,20 @@ Module Module1
                 Exit Sub
             End If
             sr = New StreamReader(Application.StartupPath & "\stfileloc.stp")
-            tmpap = sr.ReadLine
+            installFolder = sr.ReadLine
             sr.Close()
             sr = Nothing
 
-            Dim s2exists As Boolean = False
-            If Trim(tmpap) <> "" Then
-                If FolderExists(tmpap) Then
+            Dim installFolderFound As Boolean = False
+            If Trim(installFolder) <> "" Then
+                If FolderExists(installFolder) Then
                     ' Go on only if that path exists and contains "MelsaNor Programs".
-                    If InStr(tmpap, "MelsaNor Programs") > 0 Then
-                        s2exists = True
+                    If InStr(installFolder, "MelsaNor Programs") > 0 Then
+                        installFolderFound = True
                     End If
                 End If
             End If
-            If s2exists = False Then
+            If installFolderFound = False Then
                 Exit Sub
             End If
 
@@ -94,15 +94,14 @@ Module Module1
 
             ' GetValueNames returns a fixed array, so deleting values inside the loop does not
             ' disturb it.
-            Dim names As String() = Reg4.GetValueNames
-            For Each sLine In names
-                If Trim(sLine) = "STChkMyEncoderLic" Then
+            For Each valueName In Reg4.GetValueNames
+                If Trim(valueName) = "STChkMyEncoderLic" Then
                     Reg4.DeleteValue("STChkMyEncoderLic")
                 End If
-                If Trim(sLine) = "STChkMyShredderLic" Then
+                If Trim(valueName) = "STChkMyShredderLic" Then
                     Reg4.DeleteValue("STChkMyShredderLic")
                 End If
-                If Trim(sLine) = "STChkmyzipLic" Then
+                If Trim(valueName) = "STChkmyzipLic" Then
                     Reg4.DeleteValue("STChkmyzipLic")
                 End If
             Next
@@ -121,8 +120,8 @@ Module Module1
         Return MyFI.Exists
     End Function
     Public Function FolderExists(ByVal FolderPath As String) As Boolean
-        Dim MyFI As New DirectoryInfo(FolderPath)
-        Return MyFI.Exists
+        Dim MyDI As New DirectoryInfo(FolderPath)
+        Return MyDI.Exists
     End Function
     ''' <summary>
     ''' Launch failures are swallowed and the caller is not told.
