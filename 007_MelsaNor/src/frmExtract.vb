@@ -96,10 +96,8 @@ Public Class frmExtract
 
     Private Sub cmdExtractSame_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExtractSame.Click
         Dim szArchiveName As String
-        Dim tmpExtract As Extract
 
         Try
-            tmpExtract = New Extract
             szArchiveName = Path.GetFileNameWithoutExtension(strCabFile)
             ' extract all objects
             If chkAll.Checked = True Then
