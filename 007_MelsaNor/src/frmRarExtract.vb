@@ -57,8 +57,7 @@ Partial Class frmRarExtract
 
             Select Case Me.lv.SelectedItems.Count
                 Case 0
-                    ' Every "%username" in message 524 is replaced, matched
-                    ' case-insensitively.
+                    ' Every "%username" in message 524 is replaced, matched case-insensitively.
                     MsgBox(Replace(LoadAString(524), "%username", szUserName, 1, -1, CompareMethod.Text), MsgBoxStyle.Exclamation, LoadAString(300))
                     Exit Sub
                 Case Else
